@@ -1,0 +1,49 @@
+Public Class PanelRoutines
+
+#Region "Declarations"
+
+    Enum OversizeMeasureConstants As Byte
+        ''' <summary>
+        ''' The pixels, that should be added to the end of the text.
+        ''' </summary>
+        Pixels = 0
+        ''' <summary>
+        ''' The characters, that should be added to the end of the text.
+        ''' </summary>
+        Characters = 1
+    End Enum
+
+
+    Enum OversizeMethodConstants As Byte
+        ''' <summary>
+        ''' This is the default method, whereby the panel gets resized to fit the text.
+        ''' </summary>
+        Exact = 0
+        ''' <summary>
+        ''' With this method, the panel only gets resized, if it's too small to even contain the oversized text.
+        ''' </summary>
+        OnlyIfTooSmall = 1
+    End Enum
+
+#End Region
+
+#Region "Constructors"
+
+    Shared Sub New()
+        License.ReadLicenseInformation(False)
+    End Sub
+
+#End Region
+
+#Region "Public Methods"
+
+    ''' <summary>
+    ''' Writes a string into a panel and adjusts the panel if specified.
+    ''' </summary>
+    <System.ComponentModel.Description("Writes a string into a panel and adjusts the panel if specified.")> _
+    Public Shared Sub SetStringToPanel(ByVal Text As String, ByRef pnl As System.Windows.Forms.StatusBarPanel, Optional ByVal Oversize As Byte = 0, Optional ByVal OversizeMeasure As OversizeMeasureConstants = OversizeMeasureConstants.Pixels, Optional ByVal OversizeMethod As OversizeMethodConstants = OversizeMethodConstants.Exact)
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,82 @@
+Public Class ReadFromDrive
+
+#Region "Declarations"
+#End Region
+
+#Region "Variables"
+#End Region
+
+#Region "Properties"
+
+    Private Shared vArchive As ThreeStateConstants
+    Private Shared vHidden As ThreeStateConstants
+    Private Shared vNormal As Boolean
+    Private Shared vReadOnly As ThreeStateConstants
+    Private Shared vSystem As ThreeStateConstants
+#End Region
+
+#Region "Events"
+#End Region
+
+#Region "Constructors"
+
+    Shared Sub New()
+        License.ReadLicenseInformation(False)
+    End Sub
+
+#End Region
+
+#Region "Public Methods"
+
+    Private Shared Sub AddFoundFile(ByVal FileName As String, ByVal TheseFileAttributes As System.IO.FileAttributes, ByVal VB6Mode As Boolean, ByRef ThisColl As Microsoft.VisualBasic.Collection, ByVal AddDirectories As Boolean)
+
+    End Sub
+
+    Public Shared Function AddFoundFile(ByVal FileName As String, ByVal TheseFileAttributes As System.IO.FileAttributes, ByVal VB6Mode As Boolean, ByVal AddDirectories As Boolean) As Boolean
+    End Function
+
+
+    ''' <summary>
+    ''' Checks if a File Attribute equals an attribute constant like in vb(6).
+    ''' </summary>
+    ''' <param name="ThreeStateAttr">The attribute value for the attribute constant.</param>
+    ''' <param name="FileAttr">The attirbute of the file as stored in the windows file api. You can use the FileInfo.Attributes Property for that.</param>
+    ''' <returns>Boolean. True = The FileAttribute equals the constant given.</returns>
+    ''' <remarks>Use the function for Files and Folder.</remarks>
+    Public Shared Function CompareAttributes(ByVal ThreeStateAttr As ThreeStateConstants, ByVal FileAttr As Boolean) As Boolean
+    End Function
+
+    ''' <summary>
+    ''' Reads File and/or Folder names from a path.
+    ''' </summary>
+    ''' <param name="Path">The path as string of the folder that need to be read.</param>
+    ''' <param name="Pattern">The kind of files and folders to be returned. You can pass multiple patterns with a comma (',') in between the patterns. Example: "*.png,*.jpg,*.bmp"</param>
+    ''' <param name="VB6Mode">Whether to interpret Pattern as a Win32 function pattern (False), or a VB6 pattern (True).</param>
+    ''' <param name="GetDirectories">Indicates whether directories are to be searched (when VB6Mode is set to False, it overrides the criteria specified in Pattern.</param>
+    ''' <param name="GetFiles">Indicates whether files are to be searched (when VB6Mode is set to False, it overrides the criteria specified in Pattern.</param>
+    ''' <param name="ArchiveAttr">Ignored when VB6Mode is set to False, in which case Pattern is used instead. If VB6Mode is True, it indicates whether files with the archive bit set are to be included in the results. The archive bit is set when the file is first created or when it is changed. If set to True, include files only if the archive bit is set. If set to False, includes files only if the bit is not set.</param>
+    ''' <param name="HiddenAttr">Ignored when VB6Mode is set to False, in which case Pattern is used instead. If VB6Mode is True, it indicates whether files with the hidden bit set are to be included in the results. The hidden bit is set for hidden files. If set to True, include files only if the hidden bit is set. If set to False, includes files only if the bit is not set.</param>
+    ''' <param name="NormalAttr">Ignored when VB6Mode is set to False, in which case Pattern is used instead. If VB6Mode is True, it indicates whether files with the normal bit set are to be included in the results. The normal bit is set for files that have no attributes. If set to True, include files only if the normal bit is set. If set to False, includes files only if the bit is not set.</param>
+    ''' <param name="ReadOnlyAttr">Ignored when VB6Mode is set to False, in which case Pattern is used instead. If VB6Mode is True, it indicates whether files with the read only bit set are to be included in the results. The read only bit is set for files that are read-only. If set to True, include files only if the read only bit is set. If set to False, includes files only if the bit is not set.</param>
+    ''' <param name="SystemAttr">Ignored when VB6Mode is set to False, in which case Pattern is used instead. If VB6Mode is True, it indicates whether files with the system bit set are to be included in the results. The system bit is set for system files. If set to True, include files only if the system bit is set. If set to False, includes files only if the bit is not set.</param>
+    ''' <returns>An JALTAZO-Collection, that contains the Filenames that could be found. It can also be empty. Please check before using the function.</returns>
+    ''' <remarks>This function can only read file and folder levels and cannot read subdirectories.</remarks>
+    Public Shared Function ReadFiles(ByVal Path As String, ByVal Pattern As String, ByVal VB6Mode As Boolean, ByVal GetDirectories As Boolean, ByVal GetFiles As Boolean, ByVal ArchiveAttr As Boolean, ByVal HiddenAttr As Boolean, ByVal NormalAttr As Boolean, ByVal ReadOnlyAttr As Boolean, ByVal SystemAttr As Boolean) As Microsoft.VisualBasic.Collection
+    End Function
+#End Region
+
+#Region "Private Methods"
+
+    Private Shared Function GetExtensions(ByVal Patterns As String) As Microsoft.VisualBasic.Collection
+    End Function
+
+    Private Shared Function GetPosition(ByVal Pattern As String) As Integer
+    End Function
+
+    Private Shared Function GetPosition(ByVal Pattern As String, ByVal SearchPattern As String, ByVal Position As Integer) As Integer
+
+    End Function
+
+#End Region
+
+End Class

@@ -1,0 +1,15 @@
+Partial Class DrLiBo
+    Inherits HKComboBox
+
+#Region "Windows Form Designer generated code"
+    Friend WithEvents HKComboBox As HKComboBox
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+    End Sub
+
+#End Region
+
+End Class

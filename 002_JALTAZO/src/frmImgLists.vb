@@ -1,0 +1,3 @@
+Friend Class frmImgLists
+
+End Class
