@@ -72,6 +72,84 @@ Friend Class DrawingSupport
 
     End Sub
 
+#Region "Find and alignment"
+
+    ''' <summary>
+    ''' Whether an entry's text fits the search text, in the way of PartialMethod; Upper compares
+    ''' without regard to case.
+    ''' </summary>
+    Friend Shared Function TextMatches(ByVal ItemText As String, ByVal SearchText As String, ByVal Upper As Boolean, ByVal PartialMethod As PartialFindMethodConstants) As Boolean
+        If Upper Then
+            ItemText = UCase(ItemText)
+            SearchText = UCase(SearchText)
+        End If
+        Select Case PartialMethod
+            Case PartialFindMethodConstants.StartsWith : Return ItemText.StartsWith(SearchText, StringComparison.Ordinal)
+            Case PartialFindMethodConstants.EndsWith : Return ItemText.EndsWith(SearchText, StringComparison.Ordinal)
+            Case PartialFindMethodConstants.Contains : Return ItemText.Contains(SearchText)
+        End Select
+        Return ItemText = SearchText
+    End Function
+
+    ''' <summary>
+    ''' Looks for the first entry of Items that fits SearchText. Answers True when none is found,
+    ''' so a caller reads the found state as Not Find(...).
+    ''' </summary>
+    Public Function Find(ByVal SearchText As String, ByRef Index As Integer, ByRef FoundText As String, ByVal SelectEntry As Boolean, ByVal PartialMethod As PartialFindMethodConstants, ByVal Items As Object, ByVal Upper As Boolean) As Boolean
+        For I As Integer = 0 To Items.Count - 1
+            If TextMatches(Items.Item(I).ToString, SearchText, Upper, PartialMethod) Then
+                Index = I
+                FoundText = Items.Item(I).ToString
+                If SelectEntry Then vSender.SelectedIndex = I
+                Return False
+            End If
+        Next
+        Index = -1
+        FoundText = ""
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Collects every entry of Items that fits SearchText; answers True when none is found.
+    ''' </summary>
+    Public Function Find(ByVal SearchText As String, ByRef FoundIndices As Collection, ByRef FoundTexts As Collection, ByVal SelectEntry As Boolean, ByVal PartialMethod As PartialFindMethodConstants, ByVal Items As Object, ByVal Upper As Boolean) As Boolean
+        If FoundIndices Is Nothing Then FoundIndices = New Collection
+        For I As Integer = 0 To Items.Count - 1
+            If TextMatches(Items.Item(I).ToString, SearchText, Upper, PartialMethod) Then
+                FoundIndices.Add(I)
+                If FoundTexts IsNot Nothing Then FoundTexts.Add(Items.Item(I).ToString)
+            End If
+        Next
+        If SelectEntry AndAlso FoundIndices.Count > 0 Then vSender.SelectedIndex = FoundIndices(1)
+        Return FoundIndices.Count = 0
+    End Function
+
+    ''' <summary>
+    ''' The index of the first entry of the control that fits Text without regard to case, or -1.
+    ''' </summary>
+    Public Function GetEntry(ByVal Text As String, ByVal PartialMethod As PartialFindMethodConstants) As Integer
+        Dim Index As Integer = -1
+        Find(Text, Index, "", False, PartialMethod, vSender.Items, True)
+        Return Index
+    End Function
+
+    Public Function GetStringAlignmentFromVerticalAlignment(ByVal Align As HKVerticalAlignment) As StringAlignment
+        Select Case Align
+            Case HKVerticalAlignment.Center : Return StringAlignment.Center
+            Case HKVerticalAlignment.Bottom : Return StringAlignment.Far
+        End Select
+        Return StringAlignment.Near
+    End Function
+
+    ''' <summary>
+    ''' The width that a check box takes at the left of an item.
+    ''' </summary>
+    Public Function CheckWidth(ByVal g As Graphics) As Integer
+        Return CheckBoxRenderer.GetGlyphSize(g, VisualStyles.CheckBoxState.UncheckedNormal).Width + 2
+    End Function
+
+#End Region
+
 #End Region
 
     ''' <summary>

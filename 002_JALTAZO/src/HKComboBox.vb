@@ -27,7 +27,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    MyBase.New()
 
    vItems = New ObjectCollection(Me)
-   DrawSupp = New DrawingSupport
+   DrawSupp = New DrawingSupport(DrawingSupport.ControlTypeConstants.ComboBox, Me)
 
  End Sub
 
@@ -663,7 +663,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    Static i As Integer
 
    For i = 0 To Value.Length - 1
-     intAddItem(Value(i).Text, Value(i).BackColor, Value(i).ForeColor, _
+     intAddItem(Value(i).Item, Value(i).BackColor, Value(i).ForeColor, _
                 Value(i).Font, Value(i).ItemData, Value(i).ImageIndex, _
                 Value(i).Tag)
    Next
@@ -1009,10 +1009,10 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
    Public Property Item(ByVal Index As Integer) As Object
      Get
-       Item = GetBaseItem(Index).Value
+       Item = GetBaseItem(Index).Item
      End Get
      Set(ByVal Value As Object)
-       GetBaseItem(Index).Value = Value
+       GetBaseItem(Index).Item = Value
      End Set
    End Property
 

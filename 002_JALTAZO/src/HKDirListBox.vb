@@ -15,7 +15,7 @@ Public Class HKDirListBox
   Description("Gets if files/directories with Archive bit set should be displayed.")> _
   Public ReadOnly Property Archive() As ThreeStateConstants
     Get
-      Archive = DirListBox1.VB6Archive
+      Archive = DirListBox1.Archive
     End Get
   End Property
 
@@ -23,10 +23,10 @@ Public Class HKDirListBox
     Description("Gets or sets if directories should be expanded automatically.")> _
     Public Property AutoExpand() As Boolean
     Get
-      AutoExpand = DirListBox1.GetAutoExpand
+      AutoExpand = DirListBox1.AutoExpand
     End Get
     Set(ByVal Value As Boolean)
-      DirListBox1.SetAutoExpand(Value)
+      DirListBox1.AutoExpand = Value
     End Set
   End Property
 
@@ -51,7 +51,7 @@ Public Class HKDirListBox
   Description("Gets if files/directories with Hidden bit set should be displayed.")> _
   Public ReadOnly Property Hidden() As ThreeStateConstants
     Get
-      Hidden = DirListBox1.VB6Hidden
+      Hidden = DirListBox1.Hidden
     End Get
   End Property
 
@@ -59,7 +59,7 @@ Public Class HKDirListBox
    Description("Gets the string value of the specified item.")> _
   Default Public ReadOnly Property List(ByVal Index As Integer) As String
     Get
-      List = DirListBox1.VB6List(Index)
+      List = DirListBox1.List(Index)
     End Get
   End Property
 
@@ -67,7 +67,7 @@ Public Class HKDirListBox
    Description("Gets the number of items in the collection.")> _
   Public ReadOnly Property ListCount() As Integer
     Get
-      ListCount = DirListBox1.VB6ListCount
+      ListCount = DirListBox1.ListCount
     End Get
   End Property
 
@@ -75,7 +75,7 @@ Public Class HKDirListBox
    Description("Gets or sets the index specifying the selected item")> _
   Public ReadOnly Property ListIndex() As Integer
     Get
-      ListIndex = DirListBox1.VB6ListIndex
+      ListIndex = DirListBox1.ListIndex
     End Get
   End Property
 
@@ -83,7 +83,7 @@ Public Class HKDirListBox
   Description("Gets if files/directories without any other bits set should be displayed.")> _
   Public ReadOnly Property Normal() As ThreeStateConstants
     Get
-      Normal = DirListBox1.VB6Normal
+      Normal = DirListBox1.Normal
     End Get
   End Property
 
@@ -103,10 +103,10 @@ Public Class HKDirListBox
   Description("Gets or sets the file pattern which is used to display files or directories.")> _
   Public Property Pattern() As String
     Get
-      Pattern = DirListBox1.GetPattern
+      Pattern = DirListBox1.Pattern
     End Get
     Set(ByVal Value As String)
-      DirListBox1.SetPattern(Value)
+      DirListBox1.Pattern = Value
     End Set
   End Property
 
@@ -114,7 +114,7 @@ Public Class HKDirListBox
   Description("Gets if files/directories with ReadOnly bit set should be displayed.")> _
   Public ReadOnly Property [ReadOnly]() As ThreeStateConstants
     Get
-      [ReadOnly] = DirListBox1.VB6ReadOnly
+      [ReadOnly] = DirListBox1.ReadOnly
     End Get
   End Property
 
@@ -122,7 +122,7 @@ Public Class HKDirListBox
   Description("Gets if files/directories with System bit set should be displayed.")> _
   Public ReadOnly Property System() As ThreeStateConstants
     Get
-      System = DirListBox1.VB6System
+      System = DirListBox1.System
     End Get
   End Property
 
@@ -131,10 +131,10 @@ Public Class HKDirListBox
   Description("Gets or sets how the file attributes should be handled.")> _
     Public Property VB6AttributeMode() As Boolean
     Get
-      VB6AttributeMode = DirListBox1.GetVB6AttributeMode
+      VB6AttributeMode = DirListBox1.VB6AttributeMode
     End Get
     Set(ByVal Value As Boolean)
-      DirListBox1.SetVB6AttributeMode(Value)
+      DirListBox1.VB6AttributeMode = Value
     End Set
   End Property
 
@@ -142,7 +142,7 @@ Public Class HKDirListBox
   Description("Gets or sets if the DirListBox should look like a VB6 control")> _
     Public Property VB6Look() As Boolean
     Get
-      VB6Look = DirListBox1.VB6
+      VB6Look = DirListBox1.VB6Look
     End Get
     Set(ByVal Value As Boolean)
       DirListBox1.VB6Look = Value

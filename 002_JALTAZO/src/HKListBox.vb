@@ -66,6 +66,17 @@ Public Class HKListBox
         End If
     End Sub
 
+    ''' <summary>
+    ''' The check state that follows State when a three-state box is clicked.
+    ''' </summary>
+    Private Shared Function NextState(ByVal State As CheckState) As CheckState
+        Select Case State
+            Case CheckState.Unchecked : Return CheckState.Checked
+            Case CheckState.Checked : Return CheckState.Indeterminate
+        End Select
+        Return CheckState.Unchecked
+    End Function
+
     Private Sub HKListBox_MeasureItem(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles Me.MeasureItem
 
     End Sub

@@ -30,7 +30,7 @@ Public Class HKTextBox : Inherits TextBox
     ''' Once MyBase.WndProc has run, a copy or paste has already happened. To suppress one, the
     ''' message must be caught before this call.
     ''' </summary>
-    Protected Overrides Sub WndProc(ByRef m As Message)
+    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         MyBase.WndProc(m)
     End Sub
     Private Sub HandleBehavior(ByVal ThisMsg As String, ByRef m As Message)

@@ -9,7 +9,7 @@ Partial Class frmSelectFile
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    <System.CLSCompliant(False)> Friend WithEvents FileListBox1 As HKFileListBox
+    <System.CLSCompliant(False)> Friend WithEvents FileListBox1 As FiLiBo
     Friend WithEvents cmdOpen As System.Windows.Forms.Button
     Friend WithEvents cmdCancel As System.Windows.Forms.Button
     Friend WithEvents lblFileName As System.Windows.Forms.Label
