@@ -62,6 +62,7 @@ Friend Class License
     Shared Sub New()
         transMsg = New Trans()
         If Not LicenseFileRead Then
+            vTimer = New Timer()
             vTimer.Enabled = False
             ReadLicenseInformation(False)
             EnableTimer()
