@@ -59,8 +59,18 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    ByVal ForeColor As Color, ByVal Font As Font, ByVal ItemData As Integer, _
    ByVal ImageIndex As Integer, ByVal Tag As String) As Integer
 
+   Dim ThisItem As New ItemObject
+
+   ThisItem.Item = Item
+   ThisItem.BackColor = BackColor
+   ThisItem.ForeColor = ForeColor
+   ThisItem.Font = Font
+   ThisItem.ItemData = ItemData
+   ThisItem.ImageIndex = ImageIndex
+   ThisItem.Tag = Tag
+
    ' return value of the base object item collection!
-   intAddItem = GetMyBaseItems.Add(Item)
+   intAddItem = GetMyBaseItems.Add(ThisItem)
 
  End Function
 
