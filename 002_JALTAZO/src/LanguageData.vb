@@ -35,7 +35,7 @@ Public Class LanguageData
 
         <Description("Returns the LanguageCultureID as Hex.")> _
         Function LanguageCultureHexCode() As String
-            Return ("")
+            Return (Hex(LanguageCultureID).PadLeft(4, "0"c))
         End Function
     End Structure 
     ''' <summary>
@@ -53,6 +53,26 @@ Public Class LanguageData
     End Sub
 
     Private Shared Sub FillArray()
+        ' One entry for each specific culture the framework knows, with its country and its
+        ' language (the neutral parent culture).
+        If ArrayExists Then Return
+        Dim Cultures() As Globalization.CultureInfo = _
+            Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures)
+        ReDim CLD(Cultures.Length - 1)
+        For i As Integer = 0 To Cultures.Length - 1
+            Dim Region As New Globalization.RegionInfo(Cultures(i).Name)
+            With CLD(i)
+                .EnglishCountryName = Region.EnglishName
+                .NativeCountryName = Region.NativeName
+                .EnglishLanguageName = Cultures(i).Parent.EnglishName
+                .NativeLanguageName = Cultures(i).Parent.NativeName
+                .CountryISOcode = Region.TwoLetterISORegionName
+                .LanguageCultureID = Cultures(i).LCID
+                .LanguageCode = Cultures(i).TwoLetterISOLanguageName
+                .Culture = Cultures(i).Name
+            End With
+        Next
+        ArrayExists = True
     End Sub
 
     <Description("Gets the Country and Language data for the current user.")> _
@@ -61,7 +81,9 @@ Public Class LanguageData
            CountryLanguageData) _
            As _
            Boolean
-        Return (True)
+        Return (GetCountryLanguageData(CStr(Globalization.CultureInfo.CurrentCulture.LCID), _
+                                       FindMethod.ByLanguageCultureID, _
+                                       UserCountryLanguageData))
     End Function 
     <Description("Finds entries according to the specified method.")> _
     Public Overloads Shared Function GetCountryLanguageData(ByVal SearchData As  _
@@ -71,6 +93,9 @@ Public Class LanguageData
                                                              ByRef UserData As  _
                                                              CountryLanguageData) _
                                                              As Boolean
+        Dim TheseData() As CountryLanguageData = Nothing
+        If Not intGetCountryLanguageData(SearchData, ThisMethod, TheseData) Then Return (False)
+        UserData = TheseData(0)
         Return (True)
     End Function 
     <Description("Finds entries by language code.")> _
@@ -79,7 +104,7 @@ Public Class LanguageData
                                            ByRef UserData As  _
                                                              CountryLanguageData()) _
                                                              As Boolean
-        Return (True)
+        Return (intGetCountryLanguageData(LanguageCode, FindMethod.ByLanguageCode, UserData))
     End Function 
     ''' <summary>
     ''' SearchData is Object so one routine can take both text and numeric search values. The
@@ -93,6 +118,29 @@ Public Class LanguageData
                                                                  ByRef TheseData   _
                                                              As CountryLanguageData())  _
                                                              As Boolean
+        FillArray()
+        ' A culture ID may come as number or as text, also as "&H0407".
+        If ThisMethod = FindMethod.ByLanguageCultureID AndAlso Not IsNumeric(SearchData) Then Return (False)
+        Dim Found As New List(Of CountryLanguageData)
+        For Each Entry As CountryLanguageData In CLD
+            Dim EntryData As String = ""
+            Select Case ThisMethod
+                Case FindMethod.ByEnglishCountryName
+                    EntryData = Entry.EnglishCountryName
+                Case FindMethod.ByNativeCountryName
+                    EntryData = Entry.NativeCountryName
+                Case FindMethod.ByCountryISOcode
+                    EntryData = Entry.CountryISOcode
+                Case FindMethod.ByLanguageCode
+                    EntryData = Entry.LanguageCode
+                Case FindMethod.ByLanguageCultureID
+                    If Entry.LanguageCultureID = CInt(SearchData) Then Found.Add(Entry)
+                    Continue For
+            End Select
+            If String.Equals(EntryData, CStr(SearchData), StringComparison.OrdinalIgnoreCase) Then Found.Add(Entry)
+        Next
+        If Found.Count = 0 Then Return (False)
+        TheseData = Found.ToArray()
         Return (True)
     End Function 
 End Class 
