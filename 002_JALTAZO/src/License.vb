@@ -69,7 +69,17 @@ Friend Class License
         End If
     End Sub
 
+    ''' <summary>
+    ''' Starts the timer which shows the About form every MESSAGES_INTERVAL, as long as there is
+    ''' no valid license for this program.
+    ''' </summary>
     Private Shared Sub EnableTimer()
+        If ValidLicenseFile AndAlso LicenseMatchesProgram Then
+            vTimer.Enabled = False
+        Else
+            vTimer.Interval = MESSAGES_INTERVAL
+            vTimer.Enabled = True
+        End If
     End Sub
 
 #Region " Classes "
@@ -82,45 +92,191 @@ Friend Class License
 
         Private vLanguage As String
         Private Languages As System.Collections.Specialized.StringCollection
+        ''' <summary>
+        ''' Takes the language of the user if it is one of the loaded languages, else English.
+        ''' </summary>
         Private Sub GetUserLanguage()
+            Dim Culture As String = UCase(Globalization.CultureInfo.CurrentUICulture.Name)
+            Select Case Left(Culture, 2)
+                Case "ZH"
+                    If Culture.StartsWith("ZH-TW") OrElse Culture.StartsWith("ZH-HK") OrElse Culture.StartsWith("ZH-MO") OrElse Culture.StartsWith("ZH-HANT") Then
+                        vLanguage = "ZH_TW"
+                    Else
+                        vLanguage = "ZH_CN"
+                    End If
+                Case "JA" : vLanguage = "JP"
+                Case "KO" : vLanguage = "KR"
+                Case "EL" : vLanguage = "GR"
+                Case Else : vLanguage = Left(Culture, 2)
+            End Select
+            If Not Languages.Contains(vLanguage) Then vLanguage = "EN"
         End Sub
 
+        ''' <summary>
+        ''' Returns the text for a control or variable of the About form, or "" if there is none.
+        ''' </summary>
         Public Function GetTranslation(ByVal WhichControlOrVariable As String) As String
+            If ControlsOrVariables Is Nothing Then LoadTranslation()
+            For I As Integer = 1 To ControlsOrVariables.Count
+                If String.Equals(CStr(ControlsOrVariables(I)), WhichControlOrVariable, StringComparison.OrdinalIgnoreCase) Then
+                    Return CStr(TransStrings(I))
+                End If
+            Next
             Return ""
         End Function
 
         Private Sub AddStrings(ByVal ControlOrVariable As String, ByVal ThisText As String)
+            ControlsOrVariables.Add(ControlOrVariable)
+            TransStrings.Add(ThisText)
         End Sub
 
 #Region " Languages "
         Private Sub LoadDE()
+            AddStrings("frmAbout", "Info")
+            AddStrings("lblProductHead", "Produkt:")
+            AddStrings("lblLicensedHead", "Lizenziert für:")
+            AddStrings("lblCopyrightHead", "Copyright:")
+            AddStrings("lblCompanyHead", "Firma:")
+            AddStrings("lblLink", "Besuchen Sie unsere Webseite")
+            AddStrings("cmdClose2", "Schließen")
+            AddStrings("NotLicensed", "Diese Kopie ist nicht lizenziert.")
         End Sub
         Private Sub LoadEN()
+            AddStrings("frmAbout", "About")
+            AddStrings("lblProductHead", "Product:")
+            AddStrings("lblLicensedHead", "Licensed to:")
+            AddStrings("lblCopyrightHead", "Copyright:")
+            AddStrings("lblCompanyHead", "Company:")
+            AddStrings("lblLink", "Visit our web site")
+            AddStrings("cmdClose2", "Close")
+            AddStrings("NotLicensed", "This copy is not licensed.")
         End Sub
         Private Sub LoadZH_CN()
+            AddStrings("frmAbout", "关于")
+            AddStrings("lblProductHead", "产品：")
+            AddStrings("lblLicensedHead", "授权给：")
+            AddStrings("lblCopyrightHead", "版权：")
+            AddStrings("lblCompanyHead", "公司：")
+            AddStrings("lblLink", "访问我们的网站")
+            AddStrings("cmdClose2", "关闭")
+            AddStrings("NotLicensed", "此副本未获得许可。")
         End Sub
         Private Sub LoadZH_TW()
+            AddStrings("frmAbout", "關於")
+            AddStrings("lblProductHead", "產品：")
+            AddStrings("lblLicensedHead", "授權給：")
+            AddStrings("lblCopyrightHead", "版權：")
+            AddStrings("lblCompanyHead", "公司：")
+            AddStrings("lblLink", "造訪我們的網站")
+            AddStrings("cmdClose2", "關閉")
+            AddStrings("NotLicensed", "此副本未獲得授權。")
         End Sub
         Private Sub LoadJP()
+            AddStrings("frmAbout", "バージョン情報")
+            AddStrings("lblProductHead", "製品:")
+            AddStrings("lblLicensedHead", "ライセンス先:")
+            AddStrings("lblCopyrightHead", "著作権:")
+            AddStrings("lblCompanyHead", "会社:")
+            AddStrings("lblLink", "ウェブサイトを見る")
+            AddStrings("cmdClose2", "閉じる")
+            AddStrings("NotLicensed", "このコピーはライセンスされていません。")
         End Sub
         Private Sub LoadKR()
+            AddStrings("frmAbout", "정보")
+            AddStrings("lblProductHead", "제품:")
+            AddStrings("lblLicensedHead", "사용권자:")
+            AddStrings("lblCopyrightHead", "저작권:")
+            AddStrings("lblCompanyHead", "회사:")
+            AddStrings("lblLink", "웹 사이트 방문")
+            AddStrings("cmdClose2", "닫기")
+            AddStrings("NotLicensed", "이 사본은 라이선스가 없습니다.")
         End Sub
         Private Sub LoadES()
+            AddStrings("frmAbout", "Acerca de")
+            AddStrings("lblProductHead", "Producto:")
+            AddStrings("lblLicensedHead", "Con licencia para:")
+            AddStrings("lblCopyrightHead", "Copyright:")
+            AddStrings("lblCompanyHead", "Empresa:")
+            AddStrings("lblLink", "Visite nuestro sitio web")
+            AddStrings("cmdClose2", "Cerrar")
+            AddStrings("NotLicensed", "Esta copia no tiene licencia.")
         End Sub
         Private Sub LoadFR()
+            AddStrings("frmAbout", "À propos")
+            AddStrings("lblProductHead", "Produit :")
+            AddStrings("lblLicensedHead", "Licence accordée à :")
+            AddStrings("lblCopyrightHead", "Copyright :")
+            AddStrings("lblCompanyHead", "Société :")
+            AddStrings("lblLink", "Visitez notre site web")
+            AddStrings("cmdClose2", "Fermer")
+            AddStrings("NotLicensed", "Cette copie n'est pas sous licence.")
         End Sub
         Private Sub LoadIT()
+            AddStrings("frmAbout", "Informazioni")
+            AddStrings("lblProductHead", "Prodotto:")
+            AddStrings("lblLicensedHead", "Concesso in licenza a:")
+            AddStrings("lblCopyrightHead", "Copyright:")
+            AddStrings("lblCompanyHead", "Società:")
+            AddStrings("lblLink", "Visitate il nostro sito web")
+            AddStrings("cmdClose2", "Chiudi")
+            AddStrings("NotLicensed", "Questa copia non è concessa in licenza.")
         End Sub
         Private Sub LoadGR()
+            AddStrings("frmAbout", "Πληροφορίες")
+            AddStrings("lblProductHead", "Προϊόν:")
+            AddStrings("lblLicensedHead", "Άδεια χρήσης για:")
+            AddStrings("lblCopyrightHead", "Πνευματικά δικαιώματα:")
+            AddStrings("lblCompanyHead", "Εταιρεία:")
+            AddStrings("lblLink", "Επισκεφθείτε την ιστοσελίδα μας")
+            AddStrings("cmdClose2", "Κλείσιμο")
+            AddStrings("NotLicensed", "Αυτό το αντίγραφο δεν διαθέτει άδεια χρήσης.")
         End Sub
         Private Sub LoadPT()
+            AddStrings("frmAbout", "Sobre")
+            AddStrings("lblProductHead", "Produto:")
+            AddStrings("lblLicensedHead", "Licenciado para:")
+            AddStrings("lblCopyrightHead", "Direitos autorais:")
+            AddStrings("lblCompanyHead", "Empresa:")
+            AddStrings("lblLink", "Visite o nosso site")
+            AddStrings("cmdClose2", "Fechar")
+            AddStrings("NotLicensed", "Esta cópia não está licenciada.")
         End Sub
         Private Sub LoadRU()
+            AddStrings("frmAbout", "О программе")
+            AddStrings("lblProductHead", "Продукт:")
+            AddStrings("lblLicensedHead", "Лицензиат:")
+            AddStrings("lblCopyrightHead", "Авторское право:")
+            AddStrings("lblCompanyHead", "Компания:")
+            AddStrings("lblLink", "Посетите наш веб-сайт")
+            AddStrings("cmdClose2", "Закрыть")
+            AddStrings("NotLicensed", "Эта копия не лицензирована.")
         End Sub
 #End Region
 #End Region
 
+        ''' <summary>
+        ''' Loads the texts of the About form in the language of the user.
+        ''' </summary>
         Public Sub LoadTranslation()
+            TransStrings = New Collection
+            ControlsOrVariables = New Collection
+            Languages = New System.Collections.Specialized.StringCollection
+            Languages.AddRange(New String() {"DE", "EN", "ZH_CN", "ZH_TW", "JP", "KR", "ES", "FR", "IT", "GR", "PT", "RU"})
+            GetUserLanguage()
+            Select Case vLanguage
+                Case "DE" : LoadDE()
+                Case "ZH_CN" : LoadZH_CN()
+                Case "ZH_TW" : LoadZH_TW()
+                Case "JP" : LoadJP()
+                Case "KR" : LoadKR()
+                Case "ES" : LoadES()
+                Case "FR" : LoadFR()
+                Case "IT" : LoadIT()
+                Case "GR" : LoadGR()
+                Case "PT" : LoadPT()
+                Case "RU" : LoadRU()
+                Case Else : LoadEN()
+            End Select
         End Sub
     End Class
 #End Region
@@ -130,7 +286,7 @@ Friend Class License
     ''' </summary>
     Public Shared ReadOnly Property ValidLicenseFile() As Boolean
         Get
-            Return True
+            Return vValidLicenseFile
         End Get
     End Property
 
@@ -148,7 +304,8 @@ Friend Class License
     ''' </summary>
     Public Shared ReadOnly Property LicenseMatchesProgram() As Boolean
         Get
-            Return True
+            Return vValidLicenseFile AndAlso vLicenseInformation.ProgrammName = JALTAZOVersionInfo.Product _
+                   AndAlso vLicenseInformation.ProgrammVersion = JALTAZOVersionInfo.Version
         End Get
     End Property
 
@@ -156,6 +313,7 @@ Friend Class License
     ''' Shows the About screen for this application.
     ''' </summary>
     Public Shared Sub About()
+        ReadLicenseInformation(True)
     End Sub
 
 #Region " FILE FORMAT: NAME, ADDRESS, PROGRAM, VERSION "
@@ -194,7 +352,7 @@ Friend Class License
     ''' </summary>
     Public Shared ReadOnly Property RunsInIDE() As Boolean
         Get
-            Return True
+            Return Debugger.IsAttached
         End Get
     End Property
 
@@ -204,15 +362,69 @@ Friend Class License
     ''' Loads the license file and computes the information found there.
     ''' </summary>
     Public Shared Sub ReadLicenseInformation(ByVal ForceShowAboutForm As Boolean)
+        If Not LicenseFileRead Then
+            LicenseFileRead = True
+            LoadLicenceFile()
+        End If
+        If ForceShowAboutForm Then ShowAboutForm()
     End Sub
 
+    ''' <summary>
+    ''' Reads the license file beside the library (JALTAZO.lic), checks its checksum and expiry
+    ''' date and keeps its information. A missing, unreadable or wrong file gives no license.
+    ''' </summary>
     Private Shared Sub LoadLicenceFile()
+        Dim Lines() As String
+        Dim Sum As Long
+        Dim ExpiryDate As Date
+
+        vValidLicenseFile = False
+        vLicenseInformation = New ProgLicenseData
+        Try
+            Lines = IO.File.ReadAllLines(IO.Path.ChangeExtension(GetType(License).Assembly.Location, ".lic"))
+        Catch ex As Exception
+            Exit Sub
+        End Try
+        If Lines.Length <= FilePositions.Checksum Then Exit Sub
+
+        ' The checksum is the sum of the character codes of all lines before it.
+        For I As Integer = FilePositions.CustomerName To FilePositions.ExpiryDate
+            For Each ThisChar As Char In Lines(I)
+                Sum += AscW(ThisChar)
+            Next
+        Next
+        If Decoder.DecodeString(Lines(FilePositions.Checksum)) <> CStr(Sum) Then Exit Sub
+        If Not Date.TryParseExact(Decoder.DecodeString(Lines(FilePositions.ExpiryDate)), "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, ExpiryDate) Then Exit Sub
+        If ExpiryDate < Today Then Exit Sub
+
+        With vLicenseInformation
+            .KundenName = Decoder.DecodeString(Lines(FilePositions.CustomerName))
+            .Anschrift1 = Decoder.DecodeString(Lines(FilePositions.Address1))
+            .Anschrift2 = Decoder.DecodeString(Lines(FilePositions.Address2))
+            .Anschrift3 = Decoder.DecodeString(Lines(FilePositions.Address3))
+            .PLZ_Ort = Decoder.DecodeString(Lines(FilePositions.ZIP_City))
+            .Staat = Decoder.DecodeString(Lines(FilePositions.Country))
+            .ProgrammName = Decoder.DecodeString(Lines(FilePositions.Program))
+            .ProgrammVersion = Decoder.DecodeString(Lines(FilePositions.Version))
+            .Versionsart = Decoder.DecodeString(Lines(FilePositions.VersionType))
+        End With
+        vValidLicenseFile = True
     End Sub
 
     Private Shared Sub vTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles vTimer.Tick
+        ShowAboutForm()
     End Sub
 
+    ''' <summary>
+    ''' Shows the About form; the timer waits while it is open.
+    ''' </summary>
     Private Shared Sub ShowAboutForm()
+        vTimer.Enabled = False
+        If MessageCounter < Byte.MaxValue Then MessageCounter = CByte(MessageCounter + 1)
+        Using AboutForm As New frmAbout
+            AboutForm.ShowDialog()
+        End Using
+        EnableTimer()
     End Sub
 
 #End Region
