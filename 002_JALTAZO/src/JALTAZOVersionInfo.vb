@@ -14,6 +14,7 @@ Friend Class JALTAZOVersionInfo
     Public Const Company As String = "Contoso Tools"
     Public Const Copyright As String = "© 2006-2008, Contoso Tools"
     Public Const TradeMark As String = ""
+    Public Const Link As String = "https://www.contoso.com"
 
     ' ************************************************
     ' *** IMPORTANT ******************************
