@@ -20,7 +20,7 @@ Imports ADODB
         ERROR_WORKGROUP_FILE_NOT_FOUND
     End Enum
     ''' <summary>
-    ''' Unknown is first and therefore 0, which is the value vdbType holds until something
+    ''' Unknown is first and therefore 0, which is the value DBType holds until something
     ''' assigns it.
     ''' </summary>
     Public Enum JALTAZODatabaseTypes As Byte
@@ -49,7 +49,6 @@ Imports ADODB
     Private DB As String
     Private vWorkFile As String
     Private vDBPath As String
-    Private vdbType As JALTAZODatabaseTypes
     Private vdbWildcardAnyChar As String
     Private vdbWildcardOneChar As String
     Private vdbWildcardSingleDigit As String
@@ -58,37 +57,64 @@ Imports ADODB
     Public Property DBName() As String
     Public Property DBPath() As String
     ''' <summary>
-    ''' An auto-implemented property with its own hidden storage. GetdBType returns vdbType
-    ''' instead, so the two can disagree.
+    ''' The database type, which GetdBType returns too. Set it before OpenDB.
     ''' </summary>
     Public Property DBType() As JALTAZODatabaseTypes
     ''' <summary>
-    ''' These three read-only auto properties have their own hidden backing fields and can be
-    ''' set only in a constructor. Assigning vdbWildcardAnyChar, vdbWildcardOneChar or
-    ''' vdbWildcardSingleDigit does not change what they return.
+    ''' The wildcards of the opened database type for LIKE, as OpenDB sets them in
+    ''' vdbWildcardAnyChar, vdbWildcardOneChar and vdbWildcardSingleDigit.
     ''' </summary>
     ReadOnly Property dbWildcardAnyChar() As String
+        Get
+            Return vdbWildcardAnyChar
+        End Get
+    End Property
     ReadOnly Property dbWildcardOneChar() As String
+        Get
+            Return vdbWildcardOneChar
+        End Get
+    End Property
     ReadOnly Property dbWildcardSingleDigit() As String
+        Get
+            Return vdbWildcardSingleDigit
+        End Get
+    End Property
     Public Property DBWorkFile() As String
     ReadOnly Property State() As Integer
+        Get
+            If Cn Is Nothing Then Return 0
+            Return Cn.State
+        End Get
+    End Property
 
     Public Sub BeginTrans()
         ' Starts a new transaction.
+        Cn.BeginTrans()
     End Sub
     Public Sub Cancel()
         ' Is called after an .Execute has been canceled.
+        Cn.Cancel()
     End Sub
     Public Sub CloseDB()
         ' Closes the database.
+        If State <> 0 Then Cn.Close()
     End Sub
     Public Sub CommitTrans()
         ' Commits current Transaction.
+        Cn.CommitTrans()
     End Sub
     Public Function CreateExportDatabase(ByVal dbName As String, _
                                          ByVal dbType As JALTAZODatabaseTypes) As Boolean
         ' Creates a database that will be overwritten or updated by the import of an JALTAZO Exportfile.
-        Return (True)
+        ' An existing file is kept; opening a missing one creates it empty.
+        Dim NewCn As New Connection
+        Try
+            NewCn.Open(GetConnectionString(dbType, dbName))
+            NewCn.Close()
+        Catch ex As Exception
+            Return (False)
+        End Try
+        Return (CheckFileExists(dbName))
     End Function
     ''' <summary>
     ''' Blocks the calling thread, first in the message box and then while polling once per
@@ -148,17 +174,47 @@ Imports ADODB
                             Optional ByVal DBOptions As Object = Nothing) _
                             As Recordset
         ' Executes the SQL Statement.
-        Return (Nothing)
+        If DBOptions Is Nothing Then
+            Return (Cn.Execute(SQLStatement))
+        End If
+        Return (Cn.Execute(SQLStatement, , CInt(DBOptions)))
     End Function
     Public Function ExportTableToCSV(ByVal SQLQuery As String, _
                                      ByVal CSVFileName As String, _
                                      ByVal WithFieldNames As Boolean) _
                                      As Boolean
         ' Exports a Table or Query into a CSV-File.
+        ' Values are written invariant and separated by commas; a value with a comma, quote or
+        ' line break is put in quotes.
+        Dim Rs As Recordset
+        Dim Values As New List(Of String)
+        Try
+            Rs = OpenRecordset(SQLQuery, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
+            Using Writer As New StreamWriter(CSVFileName, False)
+                If WithFieldNames Then
+                    For I As Integer = 0 To Rs.Fields.Count - 1
+                        Values.Add(GetCSVValue(Rs.Fields(I).Name))
+                    Next
+                    Writer.WriteLine(String.Join(",", Values))
+                End If
+                Do Until Rs.EOF
+                    Values.Clear()
+                    For I As Integer = 0 To Rs.Fields.Count - 1
+                        Values.Add(GetCSVValue(Rs.Fields(I).Value))
+                    Next
+                    Writer.WriteLine(String.Join(",", Values))
+                    Rs.MoveNext()
+                Loop
+            End Using
+            Rs.Close()
+        Catch ex As Exception
+            Return (False)
+        End Try
         Return (True)
     End Function
     Public Sub RollBackTrans()
         ' Restores current transaction changes.
+        Cn.RollbackTrans()
     End Sub
     Public Shared Function GetConnectionString(ByVal dbType As JALTAZODatabaseTypes, _
                                                ByVal DatabaseName As String, _
@@ -169,25 +225,46 @@ Imports ADODB
                                                Optional ByVal EncryptDB As Boolean = True, _
                                                Optional ByVal CompactWithoutReplica As Boolean = False) _
                                                As String
-        Return String.Empty
+        ' Builds the connection string of the Jet OLE DB provider.
+        Select Case dbType
+            Case JALTAZODatabaseTypes.Access
+                GetConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DatabaseName & ";"
+                If WorkFileName <> "" Then
+                    GetConnectionString &= "Jet OLEDB:System database=" & WorkFileName & ";"
+                End If
+                If UserName <> "" Then
+                    GetConnectionString &= "User ID=" & UserName & ";Password=" & Password & ";"
+                End If
+                If DBPassword <> "" Then
+                    GetConnectionString &= "Jet OLEDB:Database Password=" & DBPassword & ";"
+                End If
+                GetConnectionString &= "Jet OLEDB:Encrypt Database=" & EncryptDB & ";" & _
+                                       "Jet OLEDB:Compact Without Replica Repair=" & CompactWithoutReplica & ";"
+            Case Else
+                GetConnectionString = String.Empty
+        End Select
     End Function
     Public Function GetdBType() As JALTAZODatabaseTypes
         ' Returns the database type currently set.
-        Return (vdbType)
+        Return (DBType)
     End Function
     Public Function GetFieldIndex(ByVal rs As Recordset, ByVal FieldName As String) As Short
-        ' Gets a fields index in the recordset.
-        Return 0
+        ' Gets a fields index in the recordset, -1 when it has no such field.
+        For I As Short = 0 To CShort(rs.Fields.Count - 1)
+            If String.Compare(rs.Fields(I).Name, FieldName, True) = 0 Then Return I
+        Next
+        Return -1
     End Function
     Public Function GetFieldList(ByVal TableOrQuery As String, _
                                  ByRef FieldList As String, _
                                  ParamArray DontIncludeFields() As String) As Collection
         ' Returns the field list for a given table or query.
-        Return (Nothing)
+        Return (GetFieldList(GetFieldListGetRs(TableOrQuery), FieldList, DontIncludeFields))
     End Function
     Public Function GetFieldListGetRs(ByVal TableOrQuery As String) As Recordset
         ' GetFieldList() function returning a Recordset.
-        Return (Nothing)
+        ' The fields without any row.
+        Return (OpenRecordset("SELECT * FROM [" & TableOrQuery & "] WHERE 1=0", CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly))
     End Function
     Public Function GetFieldList(ByRef Rs As Recordset, _
                                  ByRef FieldList As String, _
@@ -195,30 +272,71 @@ Imports ADODB
                                  As Collection
         ' Returns the field list for a given recordset.
         ' This function disconnects the Recordset.
-        Return (Nothing)
+        Dim Fields As New Collection
+        FieldList = ""
+        For I As Integer = 0 To Rs.Fields.Count - 1
+            Dim Name As String = Rs.Fields(I).Name
+            If Not Array.Exists(DontIncludeFields, Function(Other) String.Compare(Other, Name, True) = 0) Then
+                Fields.Add(Name)
+                FieldList &= If(FieldList = "", "", ",") & Name
+            End If
+        Next
+        Rs.ActiveConnection = Nothing
+        Return (Fields)
     End Function
     Public Shared Function GetHKSdbFieldType(ByVal Fld As ADODB.Field) As HKSdbFieldTypes
         ' Function gets his type according to his internal type value.
-        Return (Nothing)
+        Select Case Fld.Type
+            Case DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adSmallInt, _
+                 DataTypeEnum.adInteger, DataTypeEnum.adBigInt, DataTypeEnum.adSingle, _
+                 DataTypeEnum.adDouble, DataTypeEnum.adDecimal, DataTypeEnum.adNumeric
+                Return (HKSdbFieldTypes.HKSdbNumeric)
+            Case DataTypeEnum.adBoolean
+                Return (HKSdbFieldTypes.HKSdbBoolean)
+            Case DataTypeEnum.adChar, DataTypeEnum.adWChar, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, _
+                 DataTypeEnum.adLongVarChar, DataTypeEnum.adLongVarWChar
+                Return (HKSdbFieldTypes.HKSdbString)
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTime, DataTypeEnum.adDBTimeStamp
+                Return (HKSdbFieldTypes.HKSdbDateTime)
+            Case DataTypeEnum.adCurrency
+                Return (HKSdbFieldTypes.HKSdbCurrency)
+            Case DataTypeEnum.adGUID
+                Return (HKSdbFieldTypes.HKSdbGUID)
+            Case DataTypeEnum.adBinary, DataTypeEnum.adVarBinary, DataTypeEnum.adLongVarBinary
+                Return (HKSdbFieldTypes.HKSdbBinary)
+        End Select
+        Return (HKSdbFieldTypes.HKSdbUnknown)
     End Function
     Public Function GetRecordCount(ByVal TableOrQuery As String) As Long
         ' Function returns the recordcount of a table or query.
-        Return (Nothing)
+        Dim Rs As Recordset = OpenRecordset("SELECT * FROM [" & TableOrQuery & "]", CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        GetRecordCount = Rs.RecordCount
+        Rs.Close()
     End Function
     Public Overloads Function GetRecordValue(ByVal Query As String, _
                                              ByVal DefaultValue As Object) As Object
         ' Returns the one record value 'safe' with DefaultValue included.
-        Return (Nothing)
+        Return (GetRecordValue(Query, DefaultValue, True))
     End Function
     Public Overloads Function GetRecordValue(ByVal Query As String) As Object
         ' Returns the one record value 'safe' with DefaultValue = Null if dbNull=True
-        Return (Nothing)
+        Return (GetRecordValue(Query, Nothing, False))
     End Function
     Private Overloads Function GetRecordValue(ByVal Query As String, _
                                               ByVal DefaultValue As Object, _
                                               ByVal UseDefaultValue As Boolean) As Object
         'Returns the one record value 'safe'.
-        Return (Nothing)
+        ' The first field of the first row; without a row, or when it is Null, DefaultValue if
+        ' UseDefaultValue, else Null.
+        Dim Rs As Recordset = OpenRecordset(Query, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly)
+        GetRecordValue = DBNull.Value
+        If Not Rs.EOF Then
+            GetRecordValue = Rs.Fields(0).Value
+        End If
+        Rs.Close()
+        If UseDefaultValue AndAlso IsDBNull(GetRecordValue) Then
+            GetRecordValue = DefaultValue
+        End If
     End Function
     ''' <summary>
     ''' dbOpenExclusive and dbReadOnly default to False, so a plain call opens the database
@@ -235,7 +353,11 @@ Imports ADODB
         ' Opens the given Database with a workfile. (more than just one user access possible.)
         ' If no workfile exists, the database gets opened without one (will be created automatically) 
         ' and a new workfile name gets created.
-        Return 0
+        Dim WorkFile As String = ""
+        If CheckWorkfileExists(DBWorkFile) Then
+            WorkFile = DBWorkFile
+        End If
+        Return (Connect(ThisLanguage, WorkFile, dbAdminUserName, dbAdminPassword, dbPassword, dbUpdate, dbOpenExclusive, dbReadOnly, True))
     End Function
     ''' <summary>
     ''' Unlike the shorter overload, this one takes MakeDBPathAndExeName first and shows error
@@ -254,7 +376,24 @@ Imports ADODB
         ' Opens the given Database with it's default workgroup file.
         ' If no workfile exists, the workgroup file gets used (must exist).
         ' and a new workfile name gets created the existing file gets used.
-        Return (Nothing)
+        ' Protected, it opens with the work file or else the workgroup file beside the program
+        ' (MakeDBPathAndExeName with .mdw).
+        Dim WorkFile As String = ""
+        If dbOpenProtected Then
+            If CheckWorkfileExists(DBWorkFile) Then
+                WorkFile = DBWorkFile
+            Else
+                WorkFile = Path.ChangeExtension(MakeDBPathAndExeName, ".mdw")
+                If Not CheckFileExists(WorkFile) Then
+                    If ShowErrorMessage Then
+                        MessageBox.Show(GetLanguageTextReplaced("WorkgroupFileNotFound", New String() {"WORKGROUPFILE", WorkFile}, ThisLanguage), _
+                                        GetAppNameAndVersion(ThisLanguage), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                    Return (JALTAZODatabaseErrors.ERROR_WORKGROUP_FILE_NOT_FOUND)
+                End If
+            End If
+        End If
+        Return (Connect(ThisLanguage, WorkFile, dbAdminUserName, dbAdminPassword, dbPassword, dbUpdate, dbOpenExclusive, dbReadOnly, ShowErrorMessage))
     End Function
     ''' <summary>
     ''' The defaults ask ADO for a keyset cursor with optimistic locking, which is an updatable
@@ -264,21 +403,91 @@ Imports ADODB
                                   Optional ByVal CursorType As CursorTypeEnum = CursorTypeEnum.adOpenKeyset, _
                                   Optional ByVal LockEdit As LockTypeEnum = LockTypeEnum.adLockOptimistic) As Recordset
         ' Opens a 'proper' ADO Recordset
-        Return Nothing
+        Dim Rs As New Recordset
+        Rs.Open(SQLQuery, Cn, CursorType, LockEdit)
+        Return Rs
     End Function
     Public Function ReOpen() As JALTAZODatabaseErrors
         ' Reopens the database.
-        Return Nothing
+        ' Opened before, with the same connection string and mode.
+        If Cn Is Nothing Then Return JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE
+        Try
+            CloseDB()
+            Cn.Open(DB)
+        Catch ex As Exception
+            Return JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE
+        End Try
+        Return JALTAZODatabaseErrors.OK
     End Function
     Private Function CheckFileExists(ByVal ThisFileName As String) As Boolean
         ' Checks for file existence.
-        Return (False)
+        Return (File.Exists(ThisFileName))
     End Function
     Private Function CheckWorkfileExists(ByVal ThisWorkfile As String) As Boolean
         ' Checks for Workfile existence.
-        Return (False)
+        Return (CheckFileExists(ThisWorkfile))
     End Function
     Private Sub ResetVars()
         ' Resets important variables.
+        CloseDB()
+        Cn = Nothing
+        DB = ""
+        vWorkFile = ""
+        vDBPath = ""
+        vdbWildcardAnyChar = ""
+        vdbWildcardOneChar = ""
+        vdbWildcardSingleDigit = ""
     End Sub
+    ''' <summary>
+    ''' Opens DBPath/DBName for both OpenDB forms: waits for a status file unless the caller
+    ''' updates the database itself (dbUpdate), then opens in the mode asked for.
+    ''' </summary>
+    Private Function Connect(ByVal ThisLanguage As String, ByVal WorkFile As String, _
+                             ByVal UserName As String, ByVal Password As String, ByVal dbPassword As String, _
+                             ByVal dbUpdate As Boolean, ByVal dbOpenExclusive As Boolean, ByVal dbReadOnly As Boolean, _
+                             ByVal ShowErrorMessage As Boolean) As JALTAZODatabaseErrors
+        Dim Result As JALTAZODatabaseErrors
+        Dim DatabaseFile As String = Path.Combine(DBPath, DBName)
+        ResetVars()
+        If Not dbUpdate Then
+            Result = CheckStatusFile(DBPath, ShowErrorMessage, ThisLanguage)
+            If Result <> JALTAZODatabaseErrors.OK Then Return Result
+        End If
+        Try
+            If Not CheckFileExists(DatabaseFile) Then
+                Throw New FileNotFoundException(GetLanguageTextReplaced("DatabaseNotFound", New String() {"DATABASEFILE", DatabaseFile}, ThisLanguage))
+            End If
+            Cn = New Connection
+            Cn.CommandTimeout = CommandTimeout
+            Cn.Mode = If(dbOpenExclusive, ConnectModeEnum.adModeShareExclusive, ConnectModeEnum.adModeShareDenyNone) Or _
+                      If(dbReadOnly, ConnectModeEnum.adModeRead, ConnectModeEnum.adModeReadWrite)
+            DB = GetConnectionString(DBType, DatabaseFile, WorkFile, UserName, Password, dbPassword)
+            Cn.Open(DB)
+        Catch ex As Exception
+            If ShowErrorMessage Then
+                MessageBox.Show(GetLanguageTextReplaced("UnableToOpenDatabase", New String() {"DATABASEFILE", DatabaseFile, "ERRORMESSAGE", ex.Message}, ThisLanguage), _
+                                GetAppNameAndVersion(ThisLanguage), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            ResetVars()
+            Return JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE
+        End Try
+        vWorkFile = WorkFile
+        vDBPath = DBPath
+        ' Jet through ADO takes the ANSI-92 wildcards.
+        vdbWildcardAnyChar = "%"
+        vdbWildcardOneChar = "_"
+        vdbWildcardSingleDigit = "[0-9]"
+        Return JALTAZODatabaseErrors.OK
+    End Function
+    ''' <summary>
+    ''' A value as CSV text: invariant, and in quotes (with its quotes doubled) when it holds a
+    ''' comma, a quote or a line break. A Null is empty.
+    ''' </summary>
+    Private Shared Function GetCSVValue(ByVal Value As Object) As String
+        Dim Text As String = Convert.ToString(Value, Globalization.CultureInfo.InvariantCulture)
+        If Text.IndexOfAny(New Char() {","c, ControlChars.Quote, ControlChars.Cr, ControlChars.Lf}) >= 0 Then
+            Return StringAddDoubleQuotes(Text.Replace(ControlChars.Quote, ControlChars.Quote & ControlChars.Quote))
+        End If
+        Return Text
+    End Function
 End Class

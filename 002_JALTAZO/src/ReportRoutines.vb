@@ -105,7 +105,19 @@ Friend Module ReportRoutines
     ''' column for each field.
     ''' </summary>
     Public Function GetTableFromRecordset(ByVal Rs As ADODB.Recordset) As DataTable
-        Return New DataTable
+        Dim Table As New DataTable
+        Dim Values(Rs.Fields.Count - 1) As Object
+        For I As Integer = 0 To Rs.Fields.Count - 1
+            Table.Columns.Add(Rs.Fields(I).Name, GetType(Object))
+        Next
+        Do Until Rs.EOF
+            For I As Integer = 0 To Rs.Fields.Count - 1
+                Values(I) = Rs.Fields(I).Value
+            Next
+            Table.Rows.Add(Values)
+            Rs.MoveNext()
+        Loop
+        Return Table
     End Function
 
     ''' <summary>

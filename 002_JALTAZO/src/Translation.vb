@@ -118,12 +118,18 @@ Public Module Translation
                  "AbortText=Abort", "RetryText=Retry", "IgnoreText=Ignore", "HelpText=Help", "CloseText=Close", "PageText=Page", _
                  "AppNameAndVersion=%APPNAME% Version %VERSION%", _
                  "FileInUseOrBeingUpdated=The database file %DATABASEFILE% is either being used or is being updated by another user. You have to wait until the file is available.", _
-                 "StatusFilesTimeoutIn60Seconds=Status files (%STATUSFILENAME%) are deleted after 60 seconds automatically. If another application did not crash or hang, the file should be available after that time.")
+                 "StatusFilesTimeoutIn60Seconds=Status files (%STATUSFILENAME%) are deleted after 60 seconds automatically. If another application did not crash or hang, the file should be available after that time.", _
+                 "DatabaseNotFound=The database file %DATABASEFILE% was not found.", _
+                 "UnableToOpenDatabase=The database %DATABASEFILE% could not be opened: %ERRORMESSAGE%", _
+                 "WorkgroupFileNotFound=The workgroup file %WORKGROUPFILE% was not found.")
         AddTexts(LanguageConstants.German, "OKText=OK", "CancelText=Abbrechen", "YesText=Ja", "NoText=Nein", _
                  "AbortText=Abbrechen", "RetryText=Wiederholen", "IgnoreText=Ignorieren", "HelpText=Hilfe", "CloseText=Schließen", "PageText=Seite", _
                  "AppNameAndVersion=%APPNAME% Version %VERSION%", _
                  "FileInUseOrBeingUpdated=Die Datenbankdatei %DATABASEFILE% wird entweder von einem anderen Benutzer verwendet oder gerade aktualisiert. Sie müssen warten, bis die Datei verfügbar ist.", _
-                 "StatusFilesTimeoutIn60Seconds=Statusdateien (%STATUSFILENAME%) werden nach 60 Sekunden automatisch gelöscht. Wenn keine andere Anwendung abgestürzt ist oder hängt, sollte die Datei danach verfügbar sein.")
+                 "StatusFilesTimeoutIn60Seconds=Statusdateien (%STATUSFILENAME%) werden nach 60 Sekunden automatisch gelöscht. Wenn keine andere Anwendung abgestürzt ist oder hängt, sollte die Datei danach verfügbar sein.", _
+                 "DatabaseNotFound=Die Datenbankdatei %DATABASEFILE% wurde nicht gefunden.", _
+                 "UnableToOpenDatabase=Die Datenbank %DATABASEFILE% konnte nicht geöffnet werden: %ERRORMESSAGE%", _
+                 "WorkgroupFileNotFound=Die Arbeitsgruppendatei %WORKGROUPFILE% wurde nicht gefunden.")
     End Sub
 
 End Module
