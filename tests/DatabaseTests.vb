@@ -63,7 +63,6 @@ Public Class DatabaseTests
         Assert.Equal("none", Db.GetRecordValue("SELECT City FROM People WHERE ID = 3", "none"))
         Assert.Equal("none", Db.GetRecordValue("SELECT City FROM People WHERE ID = 42", "none"))
         Assert.Equal(DBNull.Value, Db.GetRecordValue("SELECT City FROM People WHERE ID = 42"))
-        Db.CloseDB()
     End Sub
 
     <Fact>
@@ -78,7 +77,6 @@ Public Class DatabaseTests
         Assert.Equal(HKSdb.HKSdbFieldTypes.HKSdbString, HKSdb.GetHKSdbFieldType(Rs.Fields("Name")))
         Assert.Equal(HKSdb.HKSdbFieldTypes.HKSdbNumeric, HKSdb.GetHKSdbFieldType(Rs.Fields("ID")))
         Assert.Equal(HKSdb.HKSdbFieldTypes.HKSdbDateTime, HKSdb.GetHKSdbFieldType(Rs.Fields("Born")))
-        Db.CloseDB()
     End Sub
 
     <Fact>
@@ -89,7 +87,6 @@ Public Class DatabaseTests
         Assert.Equal(New String() {"Name,ID,City", "Anna,1,Bern", "Cleo,3,", """Ida, Jr."",9,Biel"}, File.ReadAllLines(CSV))
         Assert.True(Db.ExportTableToCSV("SELECT Town FROM Towns WHERE Zip = 3000", CSV, False))
         Assert.Equal(New String() {"Bern"}, File.ReadAllLines(CSV))
-        Db.CloseDB()
     End Sub
 
     <Fact>
@@ -163,7 +160,6 @@ Public Class DatabaseTests
         Assert.Equal(15, Cmb.Items.Count)
         Fill.MSComboBox(Cmb, Db.OpenRecordset("SELECT City FROM People WHERE ID = 42"), Clear:=True)
         Assert.Equal(0, Cmb.Items.Count)
-        Db.CloseDB()
     End Sub
 
     <Fact>
@@ -175,7 +171,6 @@ Public Class DatabaseTests
         Dim Checked As New CheckedListBox
         Fill.MSCheckedListBox(Checked, Db.OpenRecordset("SELECT Town FROM Towns ORDER BY Zip DESC"))
         Assert.Equal("Zug|Basel|Bern", Names(Checked.Items))
-        Db.CloseDB()
     End Sub
 
     <Fact>
@@ -188,18 +183,15 @@ Public Class DatabaseTests
         Assert.Equal(4000L, Cmb.ItemData(1))
         Fill.HKComboBox(Cmb, Db.OpenRecordset("SELECT Town FROM Towns"), NoDoubleEntries:=True)
         Assert.Equal(3, Cmb.ListCount)
-        Db.CloseDB()
     End Sub
 
     <Fact>
-    Public Sub FillHKListBoxTakesTheSecondFieldAsItemData()
+    Public Sub FillHKListBoxClearsAndTakesTheSecondFieldAsItemData()
         Dim Db As HKSdb = MakeDatabase()
         Dim Lst As New HKListBox
-        Fill.HKListBox(Lst, Db.OpenRecordset("SELECT Town, Zip FROM Towns ORDER BY Zip"), IncludeItemData:=True)
-        Assert.Equal(3, Lst.ListCount)
-        Assert.Equal("Zug", Lst.List(2))
-        Assert.Equal(6300L, Lst.ItemData(2))
-        Db.CloseDB()
+        Lst.AddItem("old")
+        Fill.HKListBox(Lst, Db.OpenRecordset("SELECT Town, Zip FROM Towns WHERE Zip > 3000 ORDER BY Zip"), True, True)
+        Assert.Equal(New Object() {2, "Basel", 4000L, "Zug", 6300L}, New Object() {Lst.ListCount, Lst.List(0), Lst.ItemData(0), Lst.List(1), Lst.ItemData(1)})
     End Sub
 
     <Fact>
@@ -214,7 +206,6 @@ Public Class DatabaseTests
         Assert.Equal(8, Table.Rows.Count)
         Assert.Equal("Ben", Table.Rows(0)("Name"))
         Assert.Equal(DBNull.Value, Table.Rows(1)("City"))
-        Db.CloseDB()
     End Sub
 
 End Class
