@@ -2,7 +2,6 @@
 ' stand in the global namespace ADODB and hand the work on to SQLite (Mono.Data.Sqlite).
 ' The data source that a connection string names is a SQLite database file; SQLite knows no
 ' workgroup file, user or password, so the other parts of the string are not needed.
-Imports Mono.Data.Sqlite
 
 Namespace ADODB
 
