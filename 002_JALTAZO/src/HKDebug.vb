@@ -9,16 +9,22 @@ Public Class HKDebug
   Public Shared Sub WriteLine(ByVal PathOrFileName As String, ByVal WriteLine As String)
 
     GetDirectory(PathOrFileName)
-    Path = PathOrFileName
+    HKDebug.WriteLine(WriteLine)
 
   End Sub
 
   Public Shared Sub WriteLine(ByVal WriteLine As String)
+    IO.File.AppendAllText(IO.Path.Combine(Path, FileName), WriteLine & Environment.NewLine)
   End Sub
 
   Private Shared Sub GetDirectory(ByVal ThisDir As String)
 
-    FileName = ThisDir
+    ' a folder becomes the path, anything else the file name (with or without its own path)
+    If IO.Directory.Exists(ThisDir) Then
+      Path = ThisDir
+    Else
+      FileName = ThisDir
+    End If
 
   End Sub
 

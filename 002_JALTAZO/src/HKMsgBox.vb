@@ -127,6 +127,10 @@ Public Class HKMultiMedia
 
         <Description("Gets an Image with Alpha channel.")> _
         Public Shared Function GetVarious(ByVal PNG As VariousConstants) As Bitmap
+            If PNG = VariousConstants.None Then Return Nothing
+
+            ' the pictures are embedded in the library as JALTAZO.Resources.PNG.<name>.png
+            Return New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("JALTAZO.Resources.PNG." & PNG.ToString & ".png"))
         End Function
     End Class
 
@@ -143,11 +147,21 @@ Public Class HKMultiMedia
         End Enum
 
         Public Shared Function MessageBeep(ByVal ThisBeep As MsgBeepConstants) As Integer
+            If ThisBeep = MsgBeepConstants.NOSOUND Then Return 1
+
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Return WindowsBeep.MessageBeep(ThisBeep)
+            Else
+                Return OtherOSBeep.MessageBeep(ThisBeep)
+            End If
         End Function
 
         Private Class OtherOSBeep
 
             Public Shared Function MessageBeep(ByVal ThisBeep As MsgBeepConstants) As Integer
+                ' there are no message sounds here: each of them is the console's beep
+                Console.Beep()
+                Return 1
             End Function
 
         End Class
@@ -159,6 +173,7 @@ Public Class HKMultiMedia
 
             <Description("Executes the selected MessageBeep and returns if the command was successful or not. If the function succeeds, the return value is nonzero.")> _
             Public Shared Function MessageBeep(ByVal ThisBeep As MsgBeepConstants) As Integer
+                Return MessageBeep(CInt(ThisBeep))
             End Function
         End Class
     End Class

@@ -18,8 +18,7 @@ Public Class HKTextBox : Inherits TextBox
     Private vOnPasteMessage As String
 
     ''' <summary>
-    ''' AllowCopy and AllowPaste are auto-implemented and default to False. They do not read
-    ''' vAllowCopy or vAllowPaste.
+    ''' AllowCopy and AllowPaste default to False; WndProc reads these properties.
     ''' </summary>
     Public Property AllowCopy() As Boolean
     Public Property AllowPaste() As Boolean
@@ -27,13 +26,23 @@ Public Class HKTextBox : Inherits TextBox
     Public Property OnCopyMessage() As String
     Public Property OnPasteMessage() As String
     ''' <summary>
-    ''' Once MyBase.WndProc has run, a copy or paste has already happened. To suppress one, the
-    ''' message must be caught before this call.
+    ''' A forbidden copy or paste is caught here, before MyBase.WndProc would carry it out.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        If m.Msg = WM_COPY AndAlso Not AllowCopy Then
+            HandleBehavior(OnCopyMessage, m)
+            Exit Sub
+        End If
+        If m.Msg = WM_PASTE AndAlso Not AllowPaste Then
+            HandleBehavior(OnPasteMessage, m)
+            Exit Sub
+        End If
         MyBase.WndProc(m)
     End Sub
-    Private Sub HandleBehavior(ByVal ThisMsg As String, ByRef m As Message)
+    Private Sub HandleBehavior(ByVal ThisMsg As String, ByRef m As System.Windows.Forms.Message)
         ' A little helper function.
+        If OnForbiddenActionBeep Then HKMultiMedia.Sound.MessageBeep(HKMultiMedia.Sound.MsgBeepConstants.SIMPLEBEEP)
+        If ThisMsg <> "" Then MessageBox.Show(ThisMsg)
+        m.Result = IntPtr.Zero
     End Sub 
 End Class 

@@ -15,7 +15,21 @@ Partial Public Class OSRessources
         ''' <returns>True, if the function succeeded.</returns>
         ''' <remarks>The function returns the needed icon as reference (parameter Ico) and a boolean value, whether the process was successful or not.</remarks>
         Public Shared Function GetSystemIcon(ByVal ThisIcon As OSRessources.SystemIconConstants, ByRef Ico As System.Drawing.Icon) As Boolean
+            ' only the icons that the framework itself brings have a match here
+            Select Case ThisIcon
+                Case SystemIconConstants.Application
+                    Ico = System.Drawing.SystemIcons.Application
+                Case SystemIconConstants.QuestionMark
+                    Ico = System.Drawing.SystemIcons.Question
+                Case SystemIconConstants.Forbidden
+                    Ico = System.Drawing.SystemIcons.Error
+                Case SystemIconConstants.UserSecurity
+                    Ico = System.Drawing.SystemIcons.Shield
+                Case Else
+                    Return False
+            End Select
 
+            Return True
         End Function
 
 #End Region

@@ -66,6 +66,11 @@ Partial Public Class OSRessources
 #Region "Public Methods"
 
     Public Shared Function GetSystemIcon(ByVal ThisIcon As SystemIconConstants, ByRef Ico As System.Drawing.Icon, Optional ByVal UseNonWindowsIcons As Boolean = False) As Boolean
+        If Not UseNonWindowsIcons AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            Return WindowsRessources.GetSystemIcon(ThisIcon, Ico, Environment.OSVersion.Version.Major, Environment.OSVersion.Version.Minor)
+        Else
+            Return OtherOSRessources.GetSystemIcon(ThisIcon, Ico)
+        End If
     End Function
 
 #End Region

@@ -42,6 +42,22 @@ Public Class PanelRoutines
     ''' </summary>
     <System.ComponentModel.Description("Writes a string into a panel and adjusts the panel if specified.")> _
     Public Shared Sub SetStringToPanel(ByVal Text As String, ByRef pnl As System.Windows.Forms.StatusBarPanel, Optional ByVal Oversize As Byte = 0, Optional ByVal OversizeMeasure As OversizeMeasureConstants = OversizeMeasureConstants.Pixels, Optional ByVal OversizeMethod As OversizeMethodConstants = OversizeMethodConstants.Exact)
+        Dim ThisFont As Font = Control.DefaultFont
+        Dim NewWidth As Integer
+
+        pnl.Text = Text
+
+        ' the text is measured in the status bar's font, the oversize in pixels or as characters added to the text
+        If pnl.Parent IsNot Nothing Then ThisFont = pnl.Parent.Font
+        If OversizeMeasure = OversizeMeasureConstants.Characters Then
+            NewWidth = TextRenderer.MeasureText(Text & New String("0"c, Oversize), ThisFont).Width
+        Else
+            NewWidth = TextRenderer.MeasureText(Text, ThisFont).Width + Oversize
+        End If
+
+        If OversizeMethod = OversizeMethodConstants.Exact OrElse pnl.Width < NewWidth Then
+            pnl.Width = NewWidth
+        End If
     End Sub
 
 #End Region
