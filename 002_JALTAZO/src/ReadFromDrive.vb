@@ -29,10 +29,22 @@ Public Class ReadFromDrive
 #Region "Public Methods"
 
     Private Shared Sub AddFoundFile(ByVal FileName As String, ByVal TheseFileAttributes As System.IO.FileAttributes, ByVal VB6Mode As Boolean, ByRef ThisColl As Microsoft.VisualBasic.Collection, ByVal AddDirectories As Boolean)
-
+        ' A file that matches two patterns is added once only.
+        If AddFoundFile(FileName, TheseFileAttributes, VB6Mode, AddDirectories) AndAlso Not ThisColl.Contains(FileName) Then
+            ThisColl.Add(FileName, FileName)
+        End If
     End Sub
 
     Public Shared Function AddFoundFile(ByVal FileName As String, ByVal TheseFileAttributes As System.IO.FileAttributes, ByVal VB6Mode As Boolean, ByVal AddDirectories As Boolean) As Boolean
+        Dim IsDirectory As Boolean = (TheseFileAttributes And IO.FileAttributes.Directory) = IO.FileAttributes.Directory
+        If IsDirectory <> AddDirectories Then Return False
+        ' The attributes count in VB6 mode only.
+        If Not VB6Mode Then Return True
+        Return CompareAttributes(vArchive, (TheseFileAttributes And IO.FileAttributes.Archive) <> 0) _
+            AndAlso CompareAttributes(vHidden, (TheseFileAttributes And IO.FileAttributes.Hidden) <> 0) _
+            AndAlso CompareAttributes(If(vNormal, ThreeStateConstants.True, ThreeStateConstants.False), (TheseFileAttributes And IO.FileAttributes.Normal) <> 0) _
+            AndAlso CompareAttributes(vReadOnly, (TheseFileAttributes And IO.FileAttributes.ReadOnly) <> 0) _
+            AndAlso CompareAttributes(vSystem, (TheseFileAttributes And IO.FileAttributes.System) <> 0)
     End Function
 
 
@@ -44,6 +56,14 @@ Public Class ReadFromDrive
     ''' <returns>Boolean. True = The FileAttribute equals the constant given.</returns>
     ''' <remarks>Use the function for Files and Folder.</remarks>
     Public Shared Function CompareAttributes(ByVal ThreeStateAttr As ThreeStateConstants, ByVal FileAttr As Boolean) As Boolean
+        Select Case ThreeStateAttr
+            Case ThreeStateConstants.True
+                Return FileAttr
+            Case ThreeStateConstants.False
+                Return Not FileAttr
+            Case Else
+                Return True
+        End Select
     End Function
 
     ''' <summary>
@@ -62,19 +82,81 @@ Public Class ReadFromDrive
     ''' <returns>An JALTAZO-Collection, that contains the Filenames that could be found. It can also be empty. Please check before using the function.</returns>
     ''' <remarks>This function can only read file and folder levels and cannot read subdirectories.</remarks>
     Public Shared Function ReadFiles(ByVal Path As String, ByVal Pattern As String, ByVal VB6Mode As Boolean, ByVal GetDirectories As Boolean, ByVal GetFiles As Boolean, ByVal ArchiveAttr As Boolean, ByVal HiddenAttr As Boolean, ByVal NormalAttr As Boolean, ByVal ReadOnlyAttr As Boolean, ByVal SystemAttr As Boolean) As Microsoft.VisualBasic.Collection
+        Dim Found As New Microsoft.VisualBasic.Collection
+        vArchive = If(ArchiveAttr, ThreeStateConstants.True, ThreeStateConstants.False)
+        vHidden = If(HiddenAttr, ThreeStateConstants.True, ThreeStateConstants.False)
+        vNormal = NormalAttr
+        vReadOnly = If(ReadOnlyAttr, ThreeStateConstants.True, ThreeStateConstants.False)
+        vSystem = If(SystemAttr, ThreeStateConstants.True, ThreeStateConstants.False)
+        If Not IO.Directory.Exists(Path) Then Return Found
+
+        Dim Folder As New IO.DirectoryInfo(Path)
+        Try
+            For Each ThisPattern As String In GetExtensions(Pattern)
+                If VB6Mode Then
+                    ' VB6 patterns are those of the Like operator; file names compare without case.
+                    For Each ThisEntry As IO.FileSystemInfo In Folder.GetFileSystemInfos()
+                        If LCase(ThisEntry.Name) Like LCase(ThisPattern) Then
+                            If GetDirectories Then AddFoundFile(ThisEntry.Name, ThisEntry.Attributes, True, Found, True)
+                            If GetFiles Then AddFoundFile(ThisEntry.Name, ThisEntry.Attributes, True, Found, False)
+                        End If
+                    Next
+                Else
+                    If GetDirectories Then
+                        For Each ThisEntry As IO.DirectoryInfo In Folder.GetDirectories(ThisPattern)
+                            AddFoundFile(ThisEntry.Name, ThisEntry.Attributes, False, Found, True)
+                        Next
+                    End If
+                    If GetFiles Then
+                        For Each ThisEntry As IO.FileInfo In Folder.GetFiles(ThisPattern)
+                            AddFoundFile(ThisEntry.Name, ThisEntry.Attributes, False, Found, False)
+                        Next
+                    End If
+                End If
+            Next
+        Catch ex As UnauthorizedAccessException
+            ' A folder that may not be read gives what was found so far.
+        End Try
+        Return Found
     End Function
 #End Region
 
 #Region "Private Methods"
 
+    ''' <summary>
+    ''' Splits the comma-separated patterns into a collection; an empty string gives "*".
+    ''' </summary>
     Private Shared Function GetExtensions(ByVal Patterns As String) As Microsoft.VisualBasic.Collection
+        Dim Extensions As New Microsoft.VisualBasic.Collection
+        Dim Position As Integer
+        Dim ThisPattern As String
+        Patterns = Trim(Patterns)
+        If Patterns = "" Then Patterns = "*"
+        Do
+            Position = GetPosition(Patterns)
+            If Position = 0 Then
+                ThisPattern = Trim(Patterns)
+            Else
+                ThisPattern = Trim(Left(Patterns, Position - 1))
+                Patterns = Mid(Patterns, Position + 1)
+            End If
+            If ThisPattern <> "" Then Extensions.Add(ThisPattern)
+        Loop Until Position = 0
+        Return Extensions
     End Function
 
+    ''' <summary>
+    ''' Returns the position of the first comma in Pattern, or 0.
+    ''' </summary>
     Private Shared Function GetPosition(ByVal Pattern As String) As Integer
+        Return GetPosition(Pattern, ",", 1)
     End Function
 
+    ''' <summary>
+    ''' Returns the position of SearchPattern in Pattern from Position on, or 0.
+    ''' </summary>
     Private Shared Function GetPosition(ByVal Pattern As String, ByVal SearchPattern As String, ByVal Position As Integer) As Integer
-
+        Return InStr(Position, Pattern, SearchPattern)
     End Function
 
 #End Region
