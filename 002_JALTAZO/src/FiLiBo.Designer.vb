@@ -12,6 +12,12 @@ Partial Class FiLiBo
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'FiLiBo
+        '
+        Me.Name = "FiLiBo"
+        Me.ResumeLayout(False)
     End Sub
 
 #End Region

@@ -26,6 +26,16 @@ Partial Class FiLiBo
     Private vDontReadFiles As Boolean
 
 #Region "Public - Properties, Methods"
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        ' The files of the current folder; in VB6 attribute mode the normal ones.
+        vPattern = "*.*"
+        vPath = CurDir()
+        vNormal = True
+        ReadFiles()
+    End Sub
     ''' <summary>
     ''' None starts at 1, so 0 (the default of an unset field of this type) is not a member. The
     ''' values 1 to 3 equal SelectionMode.One, MultiSimple and MultiExtended, so a plain cast maps
@@ -50,25 +60,29 @@ Partial Class FiLiBo
     <Description("Gets or sets if files/directories with Archive bit set should be displayed.")> _
     Public Property ArchiveBit() As Boolean
         Get
-            Return True
+            Return vArchive
         End Get
         Set(ByVal Value As Boolean)
+            vArchive = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
     Public Property CheckFileExists() As Boolean
         Get
-            Return True
+            Return vCheckFileExists
         End Get
         Set(ByVal Value As Boolean)
+            vCheckFileExists = Value
         End Set
     End Property
 
     Public Property DontReadFiles() As Boolean
         Get
-            Return True
+            Return vDontReadFiles
         End Get
         Set(ByVal Value As Boolean)
+            vDontReadFiles = Value
         End Set
     End Property
 
@@ -76,9 +90,13 @@ Partial Class FiLiBo
     <Description("Gets or sets if the file names should be normal (as supplied by file system), lowercase, UPPERCASE or Natural case.")> _
     Public Property FileNameCase() As FileNameCaseConstants
         Get
-            Return Nothing
+            Return vFileNameCase
         End Get
         Set(ByVal Value As FileNameCaseConstants)
+            vFileNameCase = Value
+            For i As Integer = 0 To Items.Count - 1
+                Items(i) = SetToCase(i, Value)
+            Next
         End Set
     End Property
 
@@ -86,9 +104,19 @@ Partial Class FiLiBo
     <Description("Gets or sets the file name.")> _
     Public Property FileName() As String
         Get
-            Return ""
+            If SelectedIndex < 0 Then Return ""
+            FileName = CStr(colFiles(SelectedIndex + 1))
+            If Not intCheckFileExists(FileName) Then Return ""
+            ' VB6 gives the name alone, otherwise the full path is given.
+            If Not vVB6Behavior Then FileName = IO.Path.Combine(vPath, FileName)
         End Get
         Set(ByVal Value As String)
+            Value = IO.Path.GetFileName(Value)
+            SelectedIndex = -1
+            If colFiles Is Nothing Then Exit Property
+            For i As Integer = 1 To colFiles.Count
+                If CStr(colFiles(i)) = Value Then SelectedIndex = i - 1 : Exit For
+            Next
         End Set
     End Property
 
@@ -96,19 +124,21 @@ Partial Class FiLiBo
     <Description("Gets or sets if files/directories with Hidden bit set should be displayed.")> _
     Public Property HiddenBit() As Boolean
         Get
-            Return True
+            Return vHidden
         End Get
         Set(ByVal Value As Boolean)
+            vHidden = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
     <Description("Gets or sets if multiple files can be selected.")> _
     Public Property MultiSelect() As MultiSelectConstants
         Get
-            Return Nothing
+            Return CType(SelectionMode, MultiSelectConstants)
         End Get
         Set(ByVal Value As MultiSelectConstants)
-
+            SelectionMode = CType(Value, SelectionMode)
         End Set
     End Property
 
@@ -116,9 +146,11 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property NormalBit() As Boolean
         Get
-            Return True
+            Return vNormal
         End Get
         Set(ByVal Value As Boolean)
+            vNormal = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
@@ -126,9 +158,11 @@ Partial Class FiLiBo
     <Description("Gets or sets if files/directories with ReadOnly bit set should be displayed.")> _
     Public Property ReadOnlyBit() As Boolean
         Get
-            Return True
+            Return vReadOnly
         End Get
         Set(ByVal Value As Boolean)
+            vReadOnly = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
@@ -137,9 +171,10 @@ Partial Class FiLiBo
     ''' </summary>
     Public Property Selected(ByVal Index As Integer) As Boolean
         Get
-            Return True
+            Return GetSelected(Index)
         End Get
         Set(ByVal Value As Boolean)
+            SetSelected(Index, Value)
         End Set
     End Property
 
@@ -147,9 +182,11 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property SystemBit() As Boolean
         Get
-            Return True
+            Return vSystem
         End Get
         Set(ByVal Value As Boolean)
+            vSystem = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
@@ -157,9 +194,10 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property VB6Behavior() As Boolean
         Get
-            Return True
+            Return vVB6Behavior
         End Get
         Set(ByVal Value As Boolean)
+            vVB6Behavior = Value
         End Set
     End Property
 
@@ -167,9 +205,11 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property VB6AttributeMode() As Boolean
         Get
-            Return True
+            Return vVB6AttributeMode
         End Get
         Set(ByVal Value As Boolean)
+            vVB6AttributeMode = Value
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
@@ -188,7 +228,7 @@ Partial Class FiLiBo
     <Browsable(False)> _
     Default Public ReadOnly Property List(ByVal Index As Integer) As String
         Get
-            Return ""
+            Return CStr(Items(Index))
         End Get
     End Property
 
@@ -196,7 +236,7 @@ Partial Class FiLiBo
     <Browsable(False)> _
     Public ReadOnly Property ListCount() As Integer
         Get
-            Return 0
+            Return Items.Count
         End Get
     End Property
 
@@ -204,7 +244,7 @@ Partial Class FiLiBo
     <Browsable(False)> _
     Public ReadOnly Property ListIndex() As Integer
         Get
-            Return 0
+            Return SelectedIndex
         End Get
     End Property
 
@@ -219,9 +259,13 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property Path() As String
         Get
-            Return ""
+            Return vPath
         End Get
         Set(ByVal Value As String)
+            If Value = vPath Then Exit Property
+            vPath = Value
+            RaiseEvent PathChange(Me)
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
@@ -229,14 +273,25 @@ Partial Class FiLiBo
     <Category("Behavior")> _
     Public Property Pattern() As String
         Get
-            Return ""
+            Return vPattern
         End Get
         Set(ByVal Value As String)
+            If Value = vPattern Then Exit Property
+            vPattern = Value
+            RaiseEvent PatternChange(Me)
+            If Not vDontReadFiles Then ReadFiles()
         End Set
     End Property
 
     <Description("Reads the file names and adds them to the list.")> _
     Public Sub ReadFiles()
+        colFiles = ReadFromDrive.ReadFiles(vPath, vPattern, vVB6AttributeMode, False, True, vArchive, vHidden, vNormal, vReadOnly, vSystem)
+        BeginUpdate()
+        Items.Clear()
+        For i As Integer = 0 To colFiles.Count - 1
+            Items.Add(SetToCase(i, vFileNameCase))
+        Next
+        EndUpdate()
     End Sub
 
 #End Region
@@ -251,13 +306,23 @@ Partial Class FiLiBo
     '''''''''''''''''''''''''''''
 
     Private Function intCheckFileExists(ByVal ThisFile As String) As Boolean
-        Return True
+        If Not vCheckFileExists Then Return True
+        Return File.Exists(IO.Path.Combine(vPath, ThisFile))
     End Function
 
     '''''''''''''''''''''''''''''
     ''''' Resets the file name case to the chosen value
     Private Function SetToCase(ByVal ThisString As String, ByVal ChosenCase As FileNameCaseConstants) As String
-        Return ""
+        Select Case ChosenCase
+            Case FileNameCaseConstants.LowerCase
+                Return LCase(ThisString)
+            Case FileNameCaseConstants.UpperCase
+                Return UCase(ThisString)
+            Case FileNameCaseConstants.NaturalCase
+                Return UCase(Strings.Left(ThisString, 1)) & LCase(Mid(ThisString, 2))
+            Case Else
+                Return ThisString
+        End Select
     End Function
 
     ''' <summary>
@@ -265,7 +330,7 @@ Partial Class FiLiBo
     ''' to the other overload, even when the string holds a number.
     ''' </summary>
     Private Function SetToCase(ByVal Index As Integer, ByVal ChosenCase As FileNameCaseConstants) As String
-        Return ""
+        Return SetToCase(CStr(colFiles(Index + 1)), ChosenCase)
     End Function
 
 End Class
