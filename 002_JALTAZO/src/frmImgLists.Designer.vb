@@ -3,6 +3,10 @@ Partial Class frmImgLists
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     'Required by the Windows Form Designer
@@ -14,5 +18,23 @@ Partial Class frmImgLists
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.imglFolders = New System.Windows.Forms.ImageList(Me.components)
+        Me.SuspendLayout()
+        '
+        'imglFolders (the art is missing: blank placeholders)
+        '
+        Me.imglFolders.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
+        Me.imglFolders.ImageSize = New System.Drawing.Size(16, 16)
+        Me.imglFolders.Images.Add("Drive", New System.Drawing.Bitmap(16, 16))
+        Me.imglFolders.Images.Add("Folder", New System.Drawing.Bitmap(16, 16))
+        Me.imglFolders.Images.Add("OpenFolder", New System.Drawing.Bitmap(16, 16))
+        '
+        'frmImgLists
+        '
+        Me.ClientSize = New System.Drawing.Size(120, 40)
+        Me.Name = "frmImgLists"
+        Me.Text = "frmImgLists"
+        Me.ResumeLayout(False)
     End Sub
 End Class

@@ -1,3 +1,7 @@
 Friend Class frmImgLists
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
 End Class
