@@ -8,6 +8,13 @@ Partial Class DrLiBo
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'DrLiBo
+        '
+        Me.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.Name = "DrLiBo"
+        Me.ResumeLayout(False)
     End Sub
 
 #End Region
