@@ -106,6 +106,9 @@ Public Class FilesAndFoldersTests
         ' A folder that is not there ends at the last one that is.
         Box.Path = Path.Combine(Folder, "missing", "more")
         Assert.Equal(Folder, Box.Path)
+        Assert.Equal(3, Changes)
+        Box.Path = Path.Combine(Folder, "missing")
+        Assert.Equal(3, Changes)
         Frm.Close()
     End Sub
 

@@ -123,12 +123,13 @@ Partial Class DiLiBo
             Return vPath
         End Get
         Set(ByVal Value As String)
+            Dim OldPath As String = vPathUpper
             Value = GetProperDir(Value)
             If Not CheckDirChange(Value) Then Exit Property
             vPath = Value
-            vPathUpper = UCase(vPath)
             ReadDirectories()
-            RaiseEvent Change(Me)
+            ' A path that is not there ends at the last folder of it that is.
+            If vPathUpper <> OldPath Then RaiseEvent Change(Me)
         End Set
     End Property
 
