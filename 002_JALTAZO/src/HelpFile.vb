@@ -23,33 +23,65 @@ Public Class HelpFile
 #End Region
 #Region "Properties"
     Public Function GetPathHelpFile() As String
+        Return tPathHelpFile
     End Function
     Public Function GetContextID() As Integer
+        Return tContextID
     End Function
     Public Function GetHelpNavigator() As Windows.Forms.HelpNavigator
+        Return tHlpNav
     End Function
     Public Function GetHelpMethod() As ShowHelpMethod
+        Return UseThisMethod
     End Function
     Public Function GetKeyword() As String
+        Return tKeyword
     End Function
     Public Function GetHelpCommand() As String
+        Return tHelpCmd
     End Function
     Public Function GetHelpParameters() As Object
+        Return tHelpParams
     End Function
     Public Function GetPopupLocation() As System.Drawing.Point
+        Return tLocation
     End Function
 #End Region
 
     Public Sub UseShowHelp(ByVal HelpFilePath As String, ByVal HelpFileContextID As Integer)
+        tPathHelpFile = HelpFilePath
+        tContextID = HelpFileContextID
+        UseThisMethod = ShowHelpMethod.ShowHelp
     End Sub
     Public Sub UseShowHelp(ByVal HelpFilePath As String, ByVal HelpFileContextID As Integer, ByVal Hlpnavigator As Windows.Forms.HelpNavigator)
+        tPathHelpFile = HelpFilePath
+        tContextID = HelpFileContextID
+        tHlpNav = Hlpnavigator
+        UseThisMethod = ShowHelpMethod.ShowHelpNavigator
     End Sub
     Public Sub UseShowHelp(ByVal HelpFilePath As String, ByVal HelpFileContextID As Integer, ByVal KeyWord As String)
+        tPathHelpFile = HelpFilePath
+        tContextID = HelpFileContextID
+        tKeyword = KeyWord
+        UseThisMethod = ShowHelpMethod.ShowHelpKeyword
     End Sub
     Public Sub UseShowHelp(ByVal HelpFilePath As String, ByVal HelpFileContextID As Integer, ByVal HelpCmd As String, ByVal Params As Object)
+        tPathHelpFile = HelpFilePath
+        tContextID = HelpFileContextID
+        tHelpCmd = HelpCmd
+        tHelpParams = Params
+        UseThisMethod = ShowHelpMethod.ShowHelpCmdParam
     End Sub
     Public Sub UseShowHelpIndex(ByVal HelpFilePath As String)
+        tPathHelpFile = HelpFilePath
+        UseThisMethod = ShowHelpMethod.ShowHelpIndex
     End Sub
+    ''' <summary>
+    ''' The caption of the popup is kept as the help command.
+    ''' </summary>
     Public Sub UseShowHelpPopup(ByVal Caption As String, ByVal Location As System.Drawing.Point)
+        tHelpCmd = Caption
+        tLocation = Location
+        UseThisMethod = ShowHelpMethod.ShowHelpPopup
     End Sub
 End Class
