@@ -114,6 +114,26 @@ Public Module Translation
     Private Sub LoadTexts()
         If Texts IsNot Nothing Then Exit Sub
         Texts = New Dictionary(Of LanguageConstants, Dictionary(Of String, String))
+        AddTexts(LanguageConstants.ChineseSimplified, "OKText=确定", "CancelText=取消", "YesText=是", "NoText=否", "AbortText=中止", _
+                 "RetryText=重试", "IgnoreText=忽略", "HelpText=帮助", "CloseText=关闭", "PageText=页")
+        AddTexts(LanguageConstants.ChineseTraditional, "OKText=確定", "CancelText=取消", "YesText=是", "NoText=否", "AbortText=中止", _
+                 "RetryText=重試", "IgnoreText=略過", "HelpText=說明", "CloseText=關閉", "PageText=頁")
+        AddTexts(LanguageConstants.Japanese, "OKText=OK", "CancelText=キャンセル", "YesText=はい", "NoText=いいえ", "AbortText=中止", _
+                 "RetryText=再試行", "IgnoreText=無視", "HelpText=ヘルプ", "CloseText=閉じる", "PageText=ページ")
+        AddTexts(LanguageConstants.Korean, "OKText=확인", "CancelText=취소", "YesText=예", "NoText=아니요", "AbortText=중단", _
+                 "RetryText=다시 시도", "IgnoreText=무시", "HelpText=도움말", "CloseText=닫기", "PageText=페이지")
+        AddTexts(LanguageConstants.Spanish, "OKText=Aceptar", "CancelText=Cancelar", "YesText=Sí", "NoText=No", "AbortText=Anular", _
+                 "RetryText=Reintentar", "IgnoreText=Omitir", "HelpText=Ayuda", "CloseText=Cerrar", "PageText=Página")
+        AddTexts(LanguageConstants.French, "OKText=OK", "CancelText=Annuler", "YesText=Oui", "NoText=Non", "AbortText=Abandonner", _
+                 "RetryText=Réessayer", "IgnoreText=Ignorer", "HelpText=Aide", "CloseText=Fermer", "PageText=Page")
+        AddTexts(LanguageConstants.Italian, "OKText=OK", "CancelText=Annulla", "YesText=Sì", "NoText=No", "AbortText=Interrompi", _
+                 "RetryText=Riprova", "IgnoreText=Ignora", "HelpText=Guida", "CloseText=Chiudi", "PageText=Pagina")
+        AddTexts(LanguageConstants.Greek, "OKText=OK", "CancelText=Άκυρο", "YesText=Ναι", "NoText=Όχι", "AbortText=Διακοπή", _
+                 "RetryText=Επανάληψη", "IgnoreText=Παράβλεψη", "HelpText=Βοήθεια", "CloseText=Κλείσιμο", "PageText=Σελίδα")
+        AddTexts(LanguageConstants.Portuguese, "OKText=OK", "CancelText=Cancelar", "YesText=Sim", "NoText=Não", "AbortText=Anular", _
+                 "RetryText=Repetir", "IgnoreText=Ignorar", "HelpText=Ajuda", "CloseText=Fechar", "PageText=Página")
+        AddTexts(LanguageConstants.Russian, "OKText=ОК", "CancelText=Отмена", "YesText=Да", "NoText=Нет", "AbortText=Прервать", _
+                 "RetryText=Повторить", "IgnoreText=Пропустить", "HelpText=Справка", "CloseText=Закрыть", "PageText=Страница")
         AddTexts(LanguageConstants.English, "OKText=OK", "CancelText=Cancel", "YesText=Yes", "NoText=No", _
                  "AbortText=Abort", "RetryText=Retry", "IgnoreText=Ignore", "HelpText=Help", "CloseText=Close", "PageText=Page", _
                  "AppNameAndVersion=%APPNAME% Version %VERSION%", _
