@@ -53,6 +53,7 @@ Public Enum HKMsgBoxStyle As Integer
     DefaultButton1 = 0
     DefaultButton2 = 256
     DefaultButton3 = 512
+    DefaultButton4 = 768
     ApplicationModal = 0
     SystemModal = 4096
     MsgBoxHelp = 16384

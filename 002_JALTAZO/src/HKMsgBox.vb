@@ -33,6 +33,59 @@ Public Module HKMsgBox
                          Optional ByVal Buttons As HKMsgBoxStyle = HKMsgBoxStyle.OKOnly, _
                          Optional ByVal Title As String = vbNullString) _
                          As HKMsgBoxResult
+        Dim DefaultButton As Byte, Ico As Icon = Nothing, CustomMode As Boolean
+        Dim NumberOfButtons As Byte, ButtonPressed As Byte, MsgSound As Integer
+
+        ParseMsgBoxStyle(Buttons, DefaultButton, Ico, CustomMode, NumberOfButtons, _
+                         Button1, Button2, Button3, Button4, ButtonPressed, MsgSound)
+
+        frm = New frmHKMsgBox
+        If Title = vbNullString Then
+            If ExeOrDLL = "" Then
+                If Reflection.Assembly.GetEntryAssembly Is Nothing Then
+                    ExeOrDLL = Reflection.Assembly.GetExecutingAssembly.GetName.Name
+                Else
+                    ExeOrDLL = Reflection.Assembly.GetEntryAssembly.GetName.Name
+                End If
+            End If
+            Title = ExeOrDLL
+        End If
+        frm.Text = Title
+
+        Prompt = CheckControlForNothing(Prompt)
+        SetControlProperties(frm.lblMessage, Prompt)
+        frm.BackColor = Prompt.BackColor
+        If (Buttons And HKMsgBoxStyle.MsgBoxRight) = HKMsgBoxStyle.MsgBoxRight Then frm.lblMessage.TextAlign = ContentAlignment.TopRight
+        If (Buttons And HKMsgBoxStyle.MsgBoxRtlReading) = HKMsgBoxStyle.MsgBoxRtlReading Then frm.RightToLeft = RightToLeft.Yes
+        frm.TopMost = ((Buttons And (HKMsgBoxStyle.SystemModal Or HKMsgBoxStyle.MsgBoxSetForeground)) <> 0)
+
+        Dim Btns() As Button = {frm.Button1, frm.Button2, frm.Button3, frm.Button4}
+        Dim BtnProps() As MsgBoxControls = {Button1, Button2, Button3, Button4}
+        For I As Integer = 0 To NumberOfButtons - 1
+            SetControlProperties(Btns(I), BtnProps(I))
+        Next
+        ' The Help button is the last one and the only one with a Tag.
+        If Not CustomMode AndAlso (Buttons And HKMsgBoxStyle.MsgBoxHelp) = HKMsgBoxStyle.MsgBoxHelp Then
+            Btns(NumberOfButtons - 1).Tag = HKMsgBoxStyle.MsgBoxHelp
+        End If
+
+        If Ico Is Nothing Then
+            CheckControlSize(frm, NumberOfButtons, frmHKMsgBox.IconY1, 0)
+        Else
+            CheckControlSize(frm, NumberOfButtons, frmHKMsgBox.IconY1, CByte(Ico.Height))
+        End If
+
+        ' Without a Cancel button, the box is closed by its buttons only.
+        frm.ButtonPressed = ButtonPressed
+        frm.ControlBox = CustomMode OrElse ButtonPressed <> 0
+        If thlp IsNot Nothing Then frm.Hlp = GetIntHelpFile(thlp)
+        frm.AcceptButton = Btns(DefaultButton - 1)
+        frm.ActiveControl = Btns(DefaultButton - 1)
+        frm.UseThisIcon(Ico, MsgSound)
+
+        frm.ShowDialog()
+        Show = CType(frm.ButtonPressed, HKMsgBoxResult)
+        frm.Dispose()
     End Function
 
     <Description("Opens the message box and returns the result of the user's choice in classic MsgBox syntax.")> _
@@ -40,6 +93,32 @@ Public Module HKMsgBox
                          Optional ByVal Buttons As HKMsgBoxStyle = HKMsgBoxStyle.OKOnly, _
                          Optional ByVal Title As String = vbNullString) _
                          As MsgBoxResult
+        Dim ThisPrompt As New MsgBoxControls
+        ThisPrompt.Text = Prompt
+
+        Dim Pressed As HKMsgBoxResult = Show(ThisPrompt, Nothing, Nothing, Nothing, Nothing, Buttons, Title)
+        If Pressed = HKMsgBoxResult.None Then Return Nothing
+        Return GetClassicResults(Buttons)(Pressed - 1)
+    End Function
+
+    ''' <summary>
+    ''' Returns the answers of the buttons of a classic button set, from left to right.
+    ''' </summary>
+    Private Function GetClassicResults(ByVal Buttons As HKMsgBoxStyle) As MsgBoxResult()
+        Select Case Buttons And 15
+            Case HKMsgBoxStyle.OKCancel
+                Return New MsgBoxResult() {MsgBoxResult.Ok, MsgBoxResult.Cancel}
+            Case HKMsgBoxStyle.AbortRetryIgnore
+                Return New MsgBoxResult() {MsgBoxResult.Abort, MsgBoxResult.Retry, MsgBoxResult.Ignore}
+            Case HKMsgBoxStyle.YesNoCancel
+                Return New MsgBoxResult() {MsgBoxResult.Yes, MsgBoxResult.No, MsgBoxResult.Cancel}
+            Case HKMsgBoxStyle.YesNo
+                Return New MsgBoxResult() {MsgBoxResult.Yes, MsgBoxResult.No}
+            Case HKMsgBoxStyle.RetryCancel
+                Return New MsgBoxResult() {MsgBoxResult.Retry, MsgBoxResult.Cancel}
+            Case Else
+                Return New MsgBoxResult() {MsgBoxResult.Ok}
+        End Select
     End Function
 
     Private Sub ParseMsgBoxStyle(ByRef Buttons As HKMsgBoxStyle, _
@@ -53,25 +132,138 @@ Public Module HKMsgBox
                                  ByRef Button4 As MsgBoxControls, _
                                  ByRef ButtonPressed As Byte, _
                                  ByRef MsgSound As Integer)
+        ' DefaultButton1..4 are 0, 256, 512 and 768.
+        DefaultButton = CByte(((Buttons And &H300) >> 8) + 1)
+
+        ' The icon values are those of the message sounds.
+        MsgSound = Buttons And &H70
+        Select Case MsgSound
+            Case HKMsgBoxStyle.Critical
+                Ico = SystemIcons.Hand
+            Case HKMsgBoxStyle.Question
+                Ico = SystemIcons.Question
+            Case HKMsgBoxStyle.Exclamation
+                Ico = SystemIcons.Exclamation
+            Case HKMsgBoxStyle.Information
+                Ico = SystemIcons.Asterisk
+            Case Else
+                Ico = Nothing
+        End Select
+
+        CustomMode = (Button1 IsNot Nothing)
+        If Not CustomMode Then
+            Dim Results() As MsgBoxResult = GetClassicResults(Buttons)
+            Dim Btn(3) As MsgBoxControls
+            For I As Integer = 0 To Results.Length - 1
+                Btn(I) = New MsgBoxControls
+                Select Case Results(I)
+                    Case MsgBoxResult.Ok : Btn(I).Text = GetTranslation(TextConstants.OKText)
+                    Case MsgBoxResult.Cancel : Btn(I).Text = GetTranslation(TextConstants.CancelText)
+                    Case MsgBoxResult.Abort : Btn(I).Text = GetTranslation(TextConstants.AbortText)
+                    Case MsgBoxResult.Retry : Btn(I).Text = GetTranslation(TextConstants.RetryText)
+                    Case MsgBoxResult.Ignore : Btn(I).Text = GetTranslation(TextConstants.IgnoreText)
+                    Case MsgBoxResult.Yes : Btn(I).Text = GetTranslation(TextConstants.YesText)
+                    Case MsgBoxResult.No : Btn(I).Text = GetTranslation(TextConstants.NoText)
+                End Select
+                ' Escape and the close box answer Cancel, or OK when it stands alone.
+                If Results(I) = MsgBoxResult.Cancel OrElse Results.Length = 1 Then ButtonPressed = CByte(I + 1)
+            Next
+            If (Buttons And HKMsgBoxStyle.MsgBoxHelp) = HKMsgBoxStyle.MsgBoxHelp Then
+                Btn(Results.Length) = New MsgBoxControls
+                Btn(Results.Length).Text = GetTranslation(TextConstants.HelpText)
+            End If
+            Button1 = Btn(0) : Button2 = Btn(1) : Button3 = Btn(2) : Button4 = Btn(3)
+        End If
+
+        NumberOfButtons = CheckCustomButtonText(Button1, Button2, Button3, Button4)
+        If DefaultButton > NumberOfButtons Then DefaultButton = 1
     End Sub
 
     Private Function CheckCustomButtonText(ByRef Btn1 As MsgBoxControls, _
                                            ByRef Btn2 As MsgBoxControls, _
                                            ByRef Btn3 As MsgBoxControls, _
                                            ByRef Btn4 As MsgBoxControls) As Byte
+        Btn1 = CheckControlForNothing(Btn1)
+        Btn2 = CheckControlForNothing(Btn2)
+        Btn3 = CheckControlForNothing(Btn3)
+        Btn4 = CheckControlForNothing(Btn4)
+
+        ' The buttons up to the last one with a text are shown.
+        If Btn4.Text <> "" Then Return 4
+        If Btn3.Text <> "" Then Return 3
+        If Btn2.Text <> "" Then Return 2
+        Return 1
     End Function
 
     Private Sub SetControlProperties(ByRef ThisButton As Control, _
                                      ByVal ThisButtonProps As MsgBoxControls)
+        ThisButton.Text = ThisButtonProps.Text
+        ThisButton.Font = ThisButtonProps.Font
+        ThisButton.ForeColor = ThisButtonProps.ForeColor
+        ThisButton.BackColor = ThisButtonProps.BackColor
+        ThisButton.Visible = True
     End Sub
 
     Private Sub CheckControlSize(ByRef frm As frmHKMsgBox, _
                                  ByVal NumberOfButtons As Byte, _
                                  ByVal IconY1 As Byte, _
                                  ByVal IconHeight As Byte)
+        Const Margin As Integer = 12, ButtonGap As Integer = 6
+        Dim TextLeft As Integer = Margin
+        If IconHeight > 0 Then TextLeft = frmHKMsgBox.IconX1 + IconHeight + Margin
+
+        ' The prompt wraps at half the screen's width.
+        Dim TextSize As Size = TextRenderer.MeasureText(frm.lblMessage.Text, frm.lblMessage.Font, _
+                                                        New Size(Screen.PrimaryScreen.WorkingArea.Width \ 2, 0), TextFormatFlags.WordBreak)
+        frm.lblMessage.SetBounds(TextLeft, Math.Max(Margin, IconY1 + (IconHeight - TextSize.Height) \ 2), TextSize.Width, TextSize.Height)
+
+        ' All buttons get the width and height of the largest text.
+        Dim Btns() As Button = {frm.Button1, frm.Button2, frm.Button3, frm.Button4}
+        Dim ButtonWidth As Integer = 75, ButtonHeight As Integer = 23
+        For I As Integer = 0 To NumberOfButtons - 1
+            Dim BtnSize As Size = TextRenderer.MeasureText(Btns(I).Text, Btns(I).Font)
+            ButtonWidth = Math.Max(ButtonWidth, BtnSize.Width + 20)
+            ButtonHeight = Math.Max(ButtonHeight, BtnSize.Height + 10)
+        Next
+
+        Dim ButtonsTop As Integer = Math.Max(frm.lblMessage.Bottom, IconY1 + IconHeight) + Margin
+        Dim RowWidth As Integer = NumberOfButtons * ButtonWidth + (NumberOfButtons - 1) * ButtonGap
+        frm.ClientSize = New Size(Math.Max(frm.lblMessage.Right, RowWidth + Margin) + Margin, ButtonsTop + ButtonHeight + Margin)
+
+        Dim X As Integer = (frm.ClientSize.Width - RowWidth) \ 2
+        For I As Integer = 0 To NumberOfButtons - 1
+            Btns(I).SetBounds(X + I * (ButtonWidth + ButtonGap), ButtonsTop, ButtonWidth, ButtonHeight)
+        Next
     End Sub
 
     Private Function CheckControlForNothing(ByVal ThisControl As MsgBoxControls) As MsgBoxControls
+        If ThisControl Is Nothing Then ThisControl = New MsgBoxControls
+        If ThisControl.Font Is Nothing Then ThisControl.Font = SystemFonts.MessageBoxFont
+        If ThisControl.ForeColor.IsEmpty Then ThisControl.ForeColor = SystemColors.ControlText
+        If ThisControl.BackColor.IsEmpty Then ThisControl.BackColor = SystemColors.Control
+        Return ThisControl
+    End Function
+
+    ''' <summary>
+    ''' Returns the help settings as the help that the message box form runs.
+    ''' </summary>
+    Private Function GetIntHelpFile(ByVal Hlp As HelpFile) As intHelpFile
+        Dim IntHlp As New intHelpFile
+        Select Case Hlp.GetHelpMethod
+            Case HelpFile.ShowHelpMethod.ShowHelp
+                IntHlp.UseShowHelp(Hlp.GetPathHelpFile, Hlp.GetContextID)
+            Case HelpFile.ShowHelpMethod.ShowHelpNavigator
+                IntHlp.UseShowHelp(Hlp.GetPathHelpFile, Hlp.GetContextID, Hlp.GetHelpNavigator)
+            Case HelpFile.ShowHelpMethod.ShowHelpKeyword
+                IntHlp.UseShowHelp(Hlp.GetPathHelpFile, Hlp.GetContextID, Hlp.GetKeyword)
+            Case HelpFile.ShowHelpMethod.ShowHelpCmdParam
+                IntHlp.UseShowHelp(Hlp.GetPathHelpFile, Hlp.GetContextID, Hlp.GetHelpCommand, Hlp.GetHelpParameters)
+            Case HelpFile.ShowHelpMethod.ShowHelpIndex
+                IntHlp.UseShowHelpIndex(Hlp.GetPathHelpFile)
+            Case HelpFile.ShowHelpMethod.ShowHelpPopup
+                IntHlp.UseShowHelpPopup(Hlp.GetHelpCommand, Hlp.GetPopupLocation)
+        End Select
+        Return IntHlp
     End Function
 
     <Description("Sets or returns the file name of the Windows help file.")> _
@@ -81,7 +273,7 @@ Public Module HKMsgBox
         End Get
 
         Set(ByVal Value As HelpFile)
-            thlp = Nothing
+            thlp = Value
         End Set
     End Property
 
