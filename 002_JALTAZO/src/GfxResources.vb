@@ -22,6 +22,17 @@ Namespace Global
                 Download = 7
             End Enum
 
+            ''' <summary>
+            ''' Returns the animation as an Image, from the embedded file Resources/Videos/&lt;name&gt;.gif;
+            ''' Nothing for None.
+            ''' </summary>
+            <System.ComponentModel.Description("Returns the animation of a status window.")> _
+            Public Shared Function GetGIF(ByVal Anim As GIFConstants) As System.Drawing.Image
+                If Anim = GIFConstants.None Then Return Nothing
+                ' GDI+ needs the stream open as long as the animation runs.
+                Return System.Drawing.Image.FromStream(GetType(GfxResources).Assembly.GetManifestResourceStream("JALTAZO.Resources.Videos." & Anim.ToString & ".gif"))
+            End Function
+
         End Class
 
     End Class
