@@ -30,28 +30,82 @@ Friend Class DrawingSupport
 
     'Constructor: simply set the passed information
     Public Sub New(ByVal ControlType As ControlTypeConstants, ByRef sender As Object)
-
+        DefaultControlType = ControlType
+        vSender = sender
+        vItemInfos = New ItemInfos(CType(sender, Control), ControlType)
+        Reset()
     End Sub
 
     'Set the default values
+    ''' <summary>
+    ''' Reads the colours, font, image list, alignments and (for a list box) the style and check
+    ''' states of the control again; called whenever one of them changes.
+    ''' </summary>
     Public Sub Reset()
+        DefaultControlBackColor = vSender.BackColor
+        DefaultControlForeColor = vSender.ForeColor
+        DefaultControlFont = vSender.Font
+        DefaultImageList = vSender.ImageList
+        DefaultImageAlignment = vSender.ImageAlign
+        DefaultTextAlignment = vSender.TextAlign
 
+        vItemInfos.ImageAlignment = DefaultImageAlignment
+        vItemInfos.TextAlignment = DefaultTextAlignment
+        vItemInfos.UseGFXMode = GFXModeConstants.NotChecked
+        If DefaultImageList Is Nothing Then
+            vItemInfos.ImageSize = Size.Empty
+        Else
+            vItemInfos.ImageSize = DefaultImageList.ImageSize
+        End If
+
+        If DefaultControlType = ControlTypeConstants.ListBox Then
+            vItemInfos.CheckStates = vSender.GetItemCheckStates
+            vItemInfos.Style = vSender.Style
+        Else
+            vItemInfos.Style = HKListBox.ListBoxStyleConstants.StandardExtended
+        End If
     End Sub
 
     ''' <summary>
     ''' Meant to be called from the owner's MeasureItem handler, with the same event arguments.
     ''' </summary>
     Public Sub MeasureItem(ByVal e As System.Windows.Forms.MeasureItemEventArgs)
+        Dim ThisFont As Font = vSender.Items.Font(e.Index)
 
+        If ThisFont Is Nothing Then ThisFont = DefaultControlFont
+        CheckGFXMode()
+
+        e.ItemHeight = Math.Max(ThisFont.Height, vItemInfos.CheckBoxSize.Height)
+        If vItemInfos.UseGFXMode = GFXModeConstants.On Then
+            e.ItemHeight = Math.Max(e.ItemHeight, vItemInfos.ImageSize.Height)
+        End If
+        e.ItemHeight += 2
     End Sub
 
   
+    ''' <summary>
+    ''' Decides once after each Reset whether images are drawn: On when the control has an image
+    ''' list.
+    ''' </summary>
     Private Sub CheckGFXMode()
-
+        If vItemInfos.UseGFXMode = GFXModeConstants.NotChecked Then
+            If DefaultImageList Is Nothing Then
+                vItemInfos.UseGFXMode = GFXModeConstants.Off
+            Else
+                vItemInfos.UseGFXMode = GFXModeConstants.On
+            End If
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The offset from the item's top at which content of ContentHeight stands when aligned by
+    ''' Align.
+    ''' </summary>
     Private Function AlignItemContent(ByVal ItemHeight As Integer, ByVal ContentHeight As Integer, ByVal Align As HKVerticalAlignment) As Integer
-
+        Select Case Align
+            Case HKVerticalAlignment.Center : Return (ItemHeight - ContentHeight) \ 2
+            Case HKVerticalAlignment.Bottom : Return ItemHeight - ContentHeight
+        End Select
         Return 0
     End Function
 
@@ -61,15 +115,77 @@ Friend Class DrawingSupport
     ''' item counts as selected.
     ''' </summary>
     Public Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs, ByVal SelectedIndex As Integer)
+        Dim ThisForeColor, ThisBackColor As Color
+        Dim ThisFont As Font
+        Dim ImageIndex As Integer
+        Dim CheckBoxPt, ImagePt, TextPt As Point
 
+        ' nothing to draw (also while an item is added and its attributes are not yet stored)
+        If e.Index < 0 OrElse e.Index >= vSender.Items.Count Then Exit Sub
+
+        CheckGFXMode()
+        CheckColors(e.Index, ThisForeColor, ThisBackColor)
+        If e.Index = SelectedIndex Then
+            ThisForeColor = SystemColors.HighlightText
+            ThisBackColor = SystemColors.Highlight
+        End If
+        ThisFont = vSender.Items.Font(e.Index)
+        If ThisFont Is Nothing Then ThisFont = DefaultControlFont
+        GetPoints(e, CheckBoxPt, ImagePt, TextPt)
+
+        Using BackBrush As New SolidBrush(ThisBackColor)
+            e.Graphics.FillRectangle(BackBrush, e.Bounds)
+        End Using
+
+        ' the check box in the item's state
+        If vItemInfos.CheckBoxSize.Width > 0 Then
+            Select Case vItemInfos.CheckStates(e.Index)
+                Case CheckState.Checked : e.Graphics.DrawImageUnscaled(vItemInfos.CheckBoxChecked, CheckBoxPt)
+                Case CheckState.Indeterminate : e.Graphics.DrawImageUnscaled(vItemInfos.CheckBoxIndeterminate, CheckBoxPt)
+                Case Else : e.Graphics.DrawImageUnscaled(vItemInfos.CheckBoxUnchecked, CheckBoxPt)
+            End Select
+        End If
+
+        ImageIndex = vSender.Items.ImageIndex(e.Index)
+        If vItemInfos.UseGFXMode = GFXModeConstants.On AndAlso ImageIndex >= 0 AndAlso ImageIndex < DefaultImageList.Images.Count Then
+            DefaultImageList.Draw(e.Graphics, ImagePt, ImageIndex)
+        End If
+
+        Using TextFormat As New StringFormat, TextBrush As New SolidBrush(ThisForeColor)
+            TextFormat.LineAlignment = GetStringAlignmentFromVerticalAlignment(vItemInfos.TextAlignment)
+            e.Graphics.DrawString(vSender.GetItemText(vSender.Items.Item(e.Index)), ThisFont, TextBrush, _
+                New RectangleF(TextPt.X, TextPt.Y, e.Bounds.Right - TextPt.X, e.Bounds.Height), TextFormat)
+        End Using
+
+        e.DrawFocusRectangle()
     End Sub
 
+    ''' <summary>
+    ''' The item's colours; an empty colour stands for the control's own.
+    ''' </summary>
     Private Sub CheckColors(ByVal Index As Integer, ByRef ThisForecolor As Color, ByRef ThisBackColor As Color)
-
+        ThisForecolor = vSender.Items.ForeColor(Index)
+        ThisBackColor = vSender.Items.BackColor(Index)
+        If ThisForecolor.IsEmpty Then ThisForecolor = DefaultControlForeColor
+        If ThisBackColor.IsEmpty Then ThisBackColor = DefaultControlBackColor
     End Sub
 
+    ''' <summary>
+    ''' From the left: the check box (list box check-box styles), the image (when there is an
+    ''' image list), then the text; each aligned in the item's height.
+    ''' </summary>
     Private Sub GetPoints(ByVal e As System.Windows.Forms.DrawItemEventArgs, ByRef CheckBoxPt As Point, ByRef ImagePt As Point, ByRef TextPt As Point)
+        Dim X As Integer = e.Bounds.Left + 1
 
+        If vItemInfos.CheckBoxSize.Width > 0 Then
+            CheckBoxPt = New Point(X, e.Bounds.Top + AlignItemContent(e.Bounds.Height, vItemInfos.CheckBoxSize.Height, vItemInfos.TextAlignment))
+            X += vItemInfos.CheckBoxSize.Width + 2
+        End If
+        If vItemInfos.UseGFXMode = GFXModeConstants.On Then
+            ImagePt = New Point(X, e.Bounds.Top + AlignItemContent(e.Bounds.Height, vItemInfos.ImageSize.Height, vItemInfos.ImageAlignment))
+            X += vItemInfos.ImageSize.Width + 2
+        End If
+        TextPt = New Point(X, e.Bounds.Top)
     End Sub
 
 #Region "Find and alignment"
@@ -145,7 +261,8 @@ Friend Class DrawingSupport
     ''' The width that a check box takes at the left of an item.
     ''' </summary>
     Public Function CheckWidth(ByVal g As Graphics) As Integer
-        Return CheckBoxRenderer.GetGlyphSize(g, VisualStyles.CheckBoxState.UncheckedNormal).Width + 2
+        If vItemInfos.CheckBoxSize.Width = 0 Then Return 0
+        Return vItemInfos.CheckBoxSize.Width + 2
     End Function
 
 #End Region
@@ -198,22 +315,60 @@ Friend Class DrawingSupport
 
 #Region "Member methods"
 
+        Public Sub New(ByVal Parent As Control, ByVal ControlType As ControlTypeConstants)
+            vParent = Parent
+            Me.ControlType = ControlType
+        End Sub
 
+            ''' <summary>
+            ''' Draws the three check-box bitmaps for the check-box styles (flat for CheckBoxFlat and
+            ''' CheckBoxPopup), no taller than the parent's font; other styles have none.
+            ''' </summary>
             Private Sub CreateCheckBoxes()
+                Dim Flat As ButtonState = ButtonState.Normal
 
+                If ControlType <> ControlTypeConstants.ListBox OrElse vStyle < HKListBox.ListBoxStyleConstants.CheckBox Then
+                    vCheckBoxSize = Size.Empty
+                    vCheckBoxChecked = Nothing
+                    vCheckBoxUnchecked = Nothing
+                    vCheckBoxIndeterminate = Nothing
+                    Exit Sub
+                End If
+
+                If vStyle <> HKListBox.ListBoxStyleConstants.CheckBox Then Flat = ButtonState.Flat
+                vCheckBoxSize = CheckSize(New Size(13, 13), New Size(vParent.Font.Height, vParent.Font.Height))
+                vCheckBoxUnchecked = CreateCheckBox(Flat, False)
+                vCheckBoxChecked = CreateCheckBox(Flat Or ButtonState.Checked, False)
+                vCheckBoxIndeterminate = CreateCheckBox(Flat Or ButtonState.Checked, True)
             End Sub
 
+            Private Function CreateCheckBox(ByVal State As ButtonState, ByVal Mixed As Boolean) As Bitmap
+                Dim Bmp As New Bitmap(vCheckBoxSize.Width, vCheckBoxSize.Height)
 
+                Using g As Graphics = Graphics.FromImage(Bmp)
+                    If Mixed Then
+                        ControlPaint.DrawMixedCheckBox(g, New Rectangle(Point.Empty, vCheckBoxSize), State)
+                    Else
+                        ControlPaint.DrawCheckBox(g, New Rectangle(Point.Empty, vCheckBoxSize), State)
+                    End If
+                End Using
+                Return Bmp
+            End Function
+
+            ''' <summary>
+            ''' The size that fits in both: the smaller width and the smaller height.
+            ''' </summary>
             Private Function CheckSize(ByVal Size1 As Size, ByVal Size2 As Size) As Size
-                Return Nothing
+                Return New Size(Math.Min(Size1.Width, Size2.Width), Math.Min(Size1.Height, Size2.Height))
             End Function
 
             Public Property Style() As HKListBox.ListBoxStyleConstants
             Get
-                Return 0
+                Return vStyle
             End Get
             Set(ByVal Value As HKListBox.ListBoxStyleConstants)
-
+                vStyle = Value
+                CreateCheckBoxes()
             End Set
         End Property
 
@@ -222,7 +377,7 @@ Friend Class DrawingSupport
 
             Public ReadOnly Property CheckBoxSize() As Size
                 Get
-                Return Nothing
+                Return vCheckBoxSize
                 End Get
 
             End Property
@@ -230,7 +385,7 @@ Friend Class DrawingSupport
 
             Public ReadOnly Property CheckBoxChecked() As Bitmap
             Get
-                Return Nothing
+                Return vCheckBoxChecked
             End Get
 
         End Property
@@ -238,14 +393,14 @@ Friend Class DrawingSupport
 
             Public ReadOnly Property CheckBoxUnchecked() As Bitmap
             Get
-                Return Nothing
+                Return vCheckBoxUnchecked
             End Get
 
         End Property
 
         Public ReadOnly Property CheckBoxIndeterminate() As Bitmap
             Get
-                Return Nothing
+                Return vCheckBoxIndeterminate
             End Get
         End Property
 
