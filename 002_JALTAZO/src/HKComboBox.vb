@@ -48,6 +48,8 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
  Friend Sub SetMyBaseItem(ByVal Item As ItemObject, ByVal Index As Integer)
 
+   GetMyBaseItems.Item(Index) = Item
+
  End Sub
 
 
@@ -230,6 +232,12 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    FoundIndices = New Collection
 
    Found = Not DrawSupp.Find(SearchText, FoundIndices, FoundTexts, SelectEntry, [Partial], Me.Items, Upper)
+
+   If Not FoundItemdata Is Nothing Then
+     For Each Index As Integer In FoundIndices
+       FoundItemdata.Add(vItems.ItemData(Index))
+     Next
+   End If
 
    FindAny = Found
 
@@ -567,6 +575,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
  ' Value specified in the designer of the UI is assigned
    Set(ByVal Value As System.Windows.Forms.DrawMode)
      vDrawMode = Value
+     MyBase.DrawMode = Value
    End Set
  End Property
 
@@ -1023,6 +1032,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
      End Get
      Set(ByVal Value As Object)
        GetBaseItem(Index).Item = Value
+       vOwner.SetMyBaseItem(GetBaseItem(Index), Index)
      End Set
    End Property
 
