@@ -58,6 +58,20 @@ Public Class FindItemInList
 
     End Function
 
+    ''' <summary>
+    ''' Hands on the first found entry; -1 and "" when none was found.
+    ''' </summary>
+    Private Shared Function TakeFirst(ByVal FoundIndices As Collection, ByVal FoundTexts As Collection, ByRef Index As Integer, ByRef FoundText As String) As Boolean
+        If FoundIndices.Count = 0 Then
+            Index = -1
+            FoundText = ""
+            Return False
+        End If
+        Index = CInt(FoundIndices(1))
+        FoundText = CStr(FoundTexts(1))
+        Return True
+    End Function
+
     Private Shared Function GetItemCount(ByVal ThisObject As Object) As Integer
         If TypeOf ThisObject Is ListBox Then Return DirectCast(ThisObject, ListBox).Items.Count
         Return DirectCast(ThisObject, ComboBox).Items.Count
@@ -79,16 +93,9 @@ Public Class FindItemInList
         Dim FoundTexts As New Collection
         Dim FoundItemdata As New Collection
 
-        If FindAny(ThisObject, SearchText, FoundIndices, FoundTexts, FoundItemdata, SelectEntry, Upper, PartialFindMethod) Then
-            Index = CInt(FoundIndices(1))
-            FoundText = CStr(FoundTexts(1))
-            ItemData = CLng(FoundItemdata(1))
-            Return True
-        End If
-        Index = -1
-        FoundText = ""
         ItemData = 0
-        Return False
+        If FindAny(ThisObject, SearchText, FoundIndices, FoundTexts, FoundItemdata, SelectEntry, Upper, PartialFindMethod) Then ItemData = CLng(FoundItemdata(1))
+        Return TakeFirst(FoundIndices, FoundTexts, Index, FoundText)
     End Function
 
     <Description("Finds entries in the list.")> _
@@ -117,14 +124,8 @@ Public Class FindItemInList
         Dim FoundIndices As Collection = Nothing
         Dim FoundTexts As New Collection
 
-        If FindAnyItemData(ThisObject, SearchItemData, FoundIndices, FoundTexts, SelectEntry) Then
-            Index = CInt(FoundIndices(1))
-            FoundText = CStr(FoundTexts(1))
-            Return True
-        End If
-        Index = -1
-        FoundText = ""
-        Return False
+        FindAnyItemData(ThisObject, SearchItemData, FoundIndices, FoundTexts, SelectEntry)
+        Return TakeFirst(FoundIndices, FoundTexts, Index, FoundText)
     End Function
 
     <Description("Finds an any entry in the list with the defined ItemData.")> _
