@@ -74,6 +74,48 @@ Public Class HKReport
 
 #Region "Constructor"
 
+    ''' <summary>
+    ''' Makes the drawing state with the default fonts, colours, lines, margins and paper (A4).
+    ''' </summary>
+    Public Sub New()
+        Draw = New ReportGfxRoutines
+        Draw.Variables = New ReportGfxRoutines.internalVariables
+        With Draw.Variables
+            .DataFont = Defaults.FONT_NORMAL
+            .ColumnNameFont = Defaults.FONT_BOLD
+            .DataForeColor = Color.Black
+            .ColumnNameForeColor = Color.Black
+            .ColumnNameBackColor = Color.LightGray
+            .EvenColumnsBackColor = Color.LightGray
+            .OddColumnsBackColor = Color.Gainsboro
+            .EvenRowsBackColor = Color.White
+            .OddRowsBackColor = Color.WhiteSmoke
+            .HorizontalLineForeColor = Color.Black
+            .VerticalLineForeColor = Color.Black
+            .PrintLines = PrintLineConstants.Both
+        End With
+
+        vHeaderFont = Defaults.FONT_BOLD
+        vFooterFont = Defaults.FONT_NORMAL
+        vHeaderForeColor = Color.Black
+        vFooterForeColor = Color.Black
+        vHeaderAlignment = HorizontalAlignment.Center
+        vFooterAlignment = HorizontalAlignment.Center
+        vPrintHeaderOnEachPage = True
+        vPrintFooterOnEachPage = True
+        vPrintColumnNamesOnEachPage = True
+        vDocumentName = "document"
+
+        vPaperSize = New PaperSize("A4", 827, 1169)
+        vMinimumMargins = New Margins(50, 50, 50, 50)
+        tPageDetails = New PageSizeDetails(New Rectangle(0, 0, vPaperSize.Width, vPaperSize.Height))
+        tPageDetails.PaperDetails = vPaperSize
+        tPageDetails.CheckMargins(vMinimumMargins)
+        Draw.Variables.PageDetails = tPageDetails
+
+        Header = ""
+        Footer = ""
+    End Sub
 #End Region
 
 #Region "Properties"
@@ -409,7 +451,7 @@ Public Class HKReport
             Optional ByVal WindowState As FormWindowState = FormWindowState.Maximized) As PrintDocument
         Dim tDoc As PrintDocument
         vData = Data
-        intPrint(False, True, ShowPreview, WindowState, False)
+        intPrint(UseLandscape, True, ShowPreview, WindowState, False)
         tDoc = PrintDocument1
         Return tDoc
     End Function
@@ -435,6 +477,51 @@ Public Class HKReport
         End If
 
         PrinterSettingsToDocument(PrintDocument1, PrintDocument1.PrinterSettings)
+        With PrintDocument1
+            .DocumentName = vDocumentName
+            .DefaultPageSettings.Landscape = UseLandscape
+            If Not vPaperSize Is Nothing Then .DefaultPageSettings.PaperSize = vPaperSize
+        End With
+
+        If Not Preview Then
+            PrintDocument1.Print()
+        ElseIf ShowPreview Then
+            Dim PPreview As New HKPrintPreview
+            PrepareDocument()
+            PPreview.Document = PrintDocument1
+            PPreview.TotalPages = vTotalPages
+            PPreview.WindowState = WindowState
+            PPreview.ShowDialog()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Page details, columns, header and footer (with the print date) and the total pages of
+    ''' the document about to be printed.
+    ''' </summary>
+    Private Sub PrepareDocument()
+        tPageDetails = New PageSizeDetails(PrintDocument1)
+        tPageDetails.CheckMargins(vMinimumMargins)
+        Draw.Variables.PageDetails = tPageDetails
+        Draw.Variables.Data = vData
+        If vColumns Is Nothing Then GetColumns()
+
+        PrintDate = Now
+        tHeader = ReplaceHeaderFooterVariables(vHeader, PrintDate)
+        tFooter = ReplaceHeaderFooterVariables(vFooter, PrintDate)
+        PrepareHeaderFooterArrayY(vHeaderData, True)
+        PrepareHeaderFooterArrayY(vFooterData, False)
+        vTotalPages = GetTotalPages(PrintDocument1.PrinterSettings)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the data area of a page: below the header when the page has one, above the footer.
+    ''' </summary>
+    Private Sub SetPageMargins(ByVal Page As Integer)
+        Dim HeaderEnd As Integer = tPageDetails.Margin.Top - 1
+        If Page = 1 OrElse vPrintHeaderOnEachPage Then HeaderEnd += vHeaderTop
+        tPageDetails.ChangeHeaderAndFooterPosition(HeaderEnd, tPageDetails.Margin.Bottom - vFooterTop)
+        Draw.Variables.NewBottomLine(tPageDetails.MarginWithHeaderAndFooter.Bottom)
     End Sub
 
     Private Sub BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
@@ -442,11 +529,18 @@ Public Class HKReport
         CurrentPage = 0
         CurrentRecord = 0
         PrintCurrentCopy = 1
+        FirstRun = True
+        RaiseEvent BeginPrinting()
+        PrepareDocument()
 
     End Sub
 
     Private Sub PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         CurrentPage += 1
+        RaiseEvent PrintingPage()
+        CheckPrinterGraphics(CType(sender, PrintDocument), e.Graphics)
+        Draw.Graphics = e.Graphics
+        SetPageMargins(CurrentPage)
         With Draw.Variables
             .Data = vData
 
@@ -455,22 +549,58 @@ Public Class HKReport
             Dim RecordPosition, LastLine, EndOfDataOnCurrentLine As Integer
 
             RecordPosition = CurrentRecord
-            LastLine = vHeaderTop
+            LastLine = 0
 
             'Ausrechnen: Höhe Kolonnenköpfe
-            Draw.DrawColumNameBackground(LastLine, .PrintLines, vColumns)
+            If CurrentPage = 1 OrElse vPrintColumnNamesOnEachPage Then
+                Draw.DrawColumNameBackground(LastLine, .PrintLines, vColumns)
+                Draw.HorizontalLine(LastLine, True, .PrintLines <> PrintLineConstants.None AndAlso .PrintLines <> PrintLineConstants.Vertical)
+            End If
             PrintData(RecordPosition, LastLine, e)
             Draw.DrawStrings(.DataFont)
+            CurrentRecord = RecordPosition
+            e.HasMorePages = CurrentRecord < vData.Tables(0).DefaultView.Count
 
             FirstRun = False
         End With
 
     End Sub
 
+    ''' <summary>
+    ''' Outside Windows (Mono), the printer's graphics place and size text 100/72 times larger
+    ''' than lines in their default unit; in points, scaled back to hundredths of an inch, both
+    ''' agree. Preview graphics are left as they are.
+    ''' </summary>
+    Private Shared Sub CheckPrinterGraphics(ByVal PDoc As PrintDocument, ByVal Grph As Graphics)
+        If Environment.OSVersion.Platform = PlatformID.Unix AndAlso TypeOf PDoc.PrintController Is StandardPrintController Then
+            Grph.PageUnit = GraphicsUnit.Point
+            Grph.ResetTransform()
+            Grph.ScaleTransform(0.72F, 0.72F)
+        End If
+    End Sub
+
     Private Sub PrintHeaderFooter(ByRef tData() As HeaderFooterData, ByVal IsHeader As Boolean, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim I As Integer
-        PrepareHeaderFooterArrayX(tData, IsHeader, CurrentPage)
+        Dim tText As String
+        Dim Y As Integer = tPageDetails.Margin.Top
+        Dim Alignment As HorizontalAlignment = vHeaderAlignment
 
+        If IsHeader AndAlso CurrentPage > 1 AndAlso Not vPrintHeaderOnEachPage Then Exit Sub
+        If Not IsHeader Then
+            If CurrentPage < vTotalPages AndAlso Not vPrintFooterOnEachPage Then Exit Sub
+            Y = tPageDetails.Margin.Bottom - vFooterTop
+            Alignment = vFooterAlignment
+        End If
+
+        For I = 0 To GetArrayIndex(tData)
+            If tData(I).Text <> "" Then
+                tText = Replace(tData(I).Text, Variables.CURRENT_PAGE_NUMBER, CStr(CurrentPage), , , CompareMethod.Text)
+                tText = Replace(tText, Variables.TOTAL_PAGES, CStr(vTotalPages), , , CompareMethod.Text)
+                e.Graphics.DrawString(tText, tData(I).Font, New SolidBrush(tData(I).Color), _
+                        tPageDetails.Margin.Left + tData(I).Left _
+                        + GetLeftHeaderFooterPosition(tText, tData(I).Font, Alignment), Y + tData(I).Top)
+            End If
+        Next
     End Sub
 
     Private Sub PrintData(ByRef LastRecord As Integer, ByRef LastLine As Integer, _
@@ -479,18 +609,19 @@ Public Class HKReport
         Dim CurrentRecord As Integer = LastRecord
         With Draw.Variables
 
-            Do While True
+            Do While CurrentRecord < vData.Tables(0).DefaultView.Count
                 ComeBack = PrintRecord(CurrentRecord, LastLine, e)
                 If Not ComeBack Then
                     Exit Do
                 Else
+                    RaiseEvent PrintingRecord()
                     CurrentRecord += 1
                 End If
             Loop
-            If .PrintLines = PrintLineConstants.Vertical OrElse _
+            If .PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.AfterColumnNamesAndVertical OrElse _
                 .PrintLines = PrintLineConstants.Both Then
-                Draw.VerticalLine(.PageDetails.Margin.Left, vHeaderTop - 2, LastLine - 2 + 2 + 1)
-                Draw.VerticalLine(.PageDetails.Margin.Right, vHeaderTop - 2, LastLine - 2 + 2 + 1)
+                Draw.VerticalLine(.PageDetails.Margin.Left, .PageDetails.MarginWithHeader.Top, Draw.LineTop(LastLine))
+                Draw.VerticalLine(.PageDetails.Margin.Right, .PageDetails.MarginWithHeader.Top, Draw.LineTop(LastLine))
             End If
             LastRecord = CurrentRecord
         End With
@@ -505,10 +636,9 @@ Public Class HKReport
         If Draw.Variables.StringsToPrint Is Nothing Then Draw.Variables.StringsToPrint = New Collection
         ReDim Preserve Draw.Variables.StringsToPrintPositions(0)
 
-        LastLine += 1
         LastLineTmp = LastLine
         tY = vHeaderTop
-        LastLineOfData = LastLine - 1
+        LastLineOfData = LastLine
         With Draw.Variables
             'Hier wird Array erstellt.
             For I = 0 To vColumns.Count - 1
@@ -528,10 +658,10 @@ Public Class HKReport
 
             'Überprüfen, ob Ende vom Blatt erreicht --> abschliessen.
             Dim MaxY As Integer = .PageDetails.MarginWithHeader.Height _
-                    - (LastLineOfData * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+                    - ((LastLineOfData + 1) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
 
             Dim CheckPrintSeparatLines As Boolean = True
-            If .PrintLines = PrintLineConstants.Horizontal Then
+            If .PrintLines <> PrintLineConstants.Horizontal AndAlso .PrintLines <> PrintLineConstants.Both Then
                 CheckPrintSeparatLines = False
             End If
 
@@ -540,10 +670,10 @@ Public Class HKReport
             End If
 
 
-            If MaxY < LastLineOfData Then
+            If MaxY < 0 Then
 
                 .NewBottomLine(.PageDetails.MarginWithHeader.Bottom)
-                Draw.HorizontalLine(LastLine, True, CheckPrintSeparatLines)
+                Draw.HorizontalLine(LastLine, False, CheckPrintSeparatLines)
                 Draw.EraseStringData()
                 Return False
             End If
@@ -559,6 +689,7 @@ Public Class HKReport
     End Function
 
     Private Sub EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.EndPrint
+        RaiseEvent FinishedPrinting()
     End Sub
 #End Region
 
@@ -643,10 +774,14 @@ Public Class HKReport
 
         If IsHeader Then
             TextArr = Split(tHeader, vbCrLf)
+            ThisFont = vHeaderFont
+            ThisFontColor = vHeaderForeColor
             ReDim vHeaderData(0)
             ReDim Preserve vHeaderData(GetArrayIndex(vHeaderData) + TextArr.Length - 1)
         Else
             TextArr = Split(tFooter, vbCrLf)
+            ThisFont = vFooterFont
+            ThisFontColor = vFooterForeColor
             ReDim vFooterData(0)
             ReDim Preserve vFooterData(GetArrayIndex(vFooterData) + TextArr.Length - 1)
         End If
@@ -656,9 +791,9 @@ Public Class HKReport
         tArr = GetHeaderFooterData(IsHeader)
         For I = 0 To TextArr.Length - 1
             LastStartPos = 0
+            tText = ""
             For Each ThisChar In TextArr(I)
                 If CheckChar(ThisChar) = 0 Then
-                    LastStartPos += GetTextPosition(tText + ThisChar, ReturnValueIsFont, NextCharacterIsSpecial)
                     tText += ThisChar
                 Else
                     LastStartPos += GetTextPosition(tText, ReturnValueIsFont, NextCharacterIsSpecial)
@@ -673,7 +808,7 @@ Public Class HKReport
                     .Font = ThisFont
                     .Color = ThisFontColor
                     .Left = LastStartPos
-                    .Top = 0
+                    .Top = I * (GetFontBaseLine(ThisFont) + 2)
                     .Text = tText
                     .Size = GetStringSize(.Text, ThisFont)
                 End With
@@ -697,7 +832,7 @@ Public Class HKReport
     Private Shared Function GetFontBaseLine(ByRef fnt As Font) As Integer
         Static BaseArr As New Collection
         Dim Baseline As Integer
-        Dim IFBF As String = fnt.Name & "_" & CInt(fnt.Style).ToString
+        Dim IFBF As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
 
         On Error GoTo ex_missing_baseline
         Baseline = BaseArr.Item(IFBF)
@@ -706,7 +841,7 @@ Public Class HKReport
 ex_missing_baseline:
         If fnt Is Nothing Then fnt = New Font("Times New Roman", 12)
         With fnt
-            Baseline = .GetHeight(.Unit)
+            Baseline = .Height
         End With
 
         BaseArr.Add(Baseline, IFBF)
@@ -843,11 +978,34 @@ ex_missing_baseline:
     Public Sub GetColumns(Optional ByVal WordWrap As WordWrapConstants = WordWrapConstants.Cut, _
             Optional ByVal AlignmentColumnName As HorizontalAlignment = HorizontalAlignment.Center, _
             Optional ByVal AlignmentColumnData As HorizontalAlignment = HorizontalAlignment.Left)
-
+        vColumns = New ColumnDetails
+        For Each Col As DataColumn In vData.Tables(0).Columns
+            vColumns.AddColumn(Col.ColumnName, Col.ColumnName, 0, WordWrap, AlignmentColumnName, AlignmentColumnData)
+        Next
+        GetColumnWidths()
     End Sub
 
+    ''' <summary>
+    ''' Gives each column the width of its widest text (name or data) and then stretches or
+    ''' narrows all widths alike so that the columns fill the width of the page.
+    ''' </summary>
     Private Sub GetColumnWidths()
+        Dim I, Row As Integer
+        Dim tWidth, Total As Single
+        With Draw.Variables
+            For I = 0 To vColumns.Count - 1
+                tWidth = GetStringSize(vColumns.ColumnName(I) & " ", .ColumnNameFont).Width
+                For Row = 0 To vData.Tables(0).DefaultView.Count - 1
+                    tWidth = Max(tWidth, GetStringSize(DataGet(vData, Row, vColumns.FieldName(I), True) & " ", .DataFont).Width)
+                Next
+                vColumns.ColumnWidth(I) = tWidth
+                Total += tWidth
+            Next
 
+            For I = 0 To vColumns.Count - 1
+                vColumns.ColumnWidth(I) = vColumns.ColumnWidth(I) * tPageDetails.Margin.Width / Total
+            Next
+        End With
     End Sub
 #End Region
 
@@ -909,28 +1067,28 @@ ex_missing_baseline:
         PrSettings.MinimumPage = 1
         VarRecordPosition = 0
         With Draw.Variables
+            'Same layout as PrintPage: line 0 holds the column names, a record takes one line.
+            SetPageMargins(PagesPrinted)
+            LastDataRow = 1
+            x = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
 
             Do Until VarRecordPosition > vData.Tables(0).DefaultView.Count - 1 OrElse _
             VarRecordPosition = vData.Tables(0).DefaultView.Count
 
-                Select Case vHeaderTop + (LastDataRow * (GetFontBaseLine(.DataFont) + LINE_DISTANCE)) + GetFontBaseLine(.DataFont)
-                    Case Is = .PageDetails.MarginWithHeaderAndFooter.Top
-                        PagesPrinted += 1
+                Select Case .PageDetails.MarginWithHeader.Height + x - ((LastDataRow + 1) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+                    Case Is >= 0
                         VarRecordPosition += 1
-                        LastDataRow = vHeaderTop
+                        LastDataRow += 1
 
-                    Case Is > .PageDetails.MarginWithHeaderAndFooter.Top
+                    Case Else
                         'Existing contents spills into footer.
                         PagesPrinted += 1
-
-                        'think of: record was printed on previous page, but 
-                        'contents still spills into footer.
-                        LastDataRow = vHeaderTop
+                        SetPageMargins(PagesPrinted)
+                        LastDataRow = IIf(vPrintColumnNamesOnEachPage, 1, 0)
                 End Select
             Loop
 
-            'First page number is 0
-            Return PagesPrinted - 1
+            Return PagesPrinted
         End With
     End Function
 
@@ -965,6 +1123,7 @@ ex_missing_baseline:
         Private vMarginWithHeader As Rectangle
         Private vMarginWithFooter As Rectangle
         Private vMarginWithoutHeaderAndFooter As Rectangle
+        Private vPageBounds As Rectangle            'The whole page
 
 #Region "Constructors"
 
@@ -976,7 +1135,7 @@ ex_missing_baseline:
                 vMarginWithHeader = .MarginWithHeader
                 vMarginWithFooter = .MarginWithFooter
                 vMarginWithoutHeaderAndFooter = .MarginWithoutHeaderAndFooter
-
+                vPageBounds = .vPageBounds
             End With
         End Sub
 
@@ -990,6 +1149,7 @@ ex_missing_baseline:
 
         Sub New(ByVal Rect As Rectangle)
             vMargin = Rect
+            vPageBounds = Rect
         End Sub
 
 #End Region
@@ -998,9 +1158,10 @@ ex_missing_baseline:
             'Offset of minimumMargIns is set
             vPaperDetails = PDoc.DefaultPageSettings.PaperSize
             With vPaperDetails
+                vPageBounds = IIf(PDoc.DefaultPageSettings.Landscape, New Rectangle(0, 0, .Height, .Width), New Rectangle(0, 0, .Width, .Height))
                 vMargin = New Rectangle(MinimumMargins.Left, MinimumMargins.Top, _
-                                PDoc.DefaultPageSettings.Bounds.Width - MinimumMargins.Right, _
-                                PDoc.DefaultPageSettings.Bounds.Height - MinimumMargins.Bottom)
+                                vPageBounds.Width - MinimumMargins.Left - MinimumMargins.Right, _
+                                vPageBounds.Height - MinimumMargins.Top - MinimumMargins.Bottom)
             End With
 
             CopyFromMargin()
@@ -1009,7 +1170,15 @@ ex_missing_baseline:
 
 #Region "Change Page Details"
 
+        ''' <summary>
+        ''' Narrows the margin rectangle so that it keeps at least Thesemargins from the page's edges.
+        ''' </summary>
         Public Sub CheckMargins(ByVal Thesemargins As Margins)
+            vMargin = Rectangle.FromLTRB(Max(vMargin.Left, vPageBounds.Left + Thesemargins.Left), _
+                                         Max(vMargin.Top, vPageBounds.Top + Thesemargins.Top), _
+                                         Min(vMargin.Right, vPageBounds.Right - Thesemargins.Right), _
+                                         Min(vMargin.Bottom, vPageBounds.Bottom - Thesemargins.Bottom))
+            CopyFromMargin()
         End Sub
 
         Private Sub CopyFromMargin()
@@ -1148,13 +1317,13 @@ ex_missing_baseline:
                     Optional ByVal AddHorLine As Boolean = True)
             Dim Y As Integer
             With Variables
-                'If addHorLine then an extra pixel is added.
-                If ChangeLastLine Then LastLine += IIf(AddHorLine, 2, 1)
+                'LastLine goes on to the next line, the line is drawn on its top when AddHorLine.
+                If ChangeLastLine Then LastLine += 1
 
                 Y = .PageDetails.MarginWithHeader.Top + (LastLine * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
 
-                If Not IsNothing(Graphics) Then
-                    Graphics.DrawLine(penLineColor, .PageDetails.Margin.Left, Y, _
+                If AddHorLine AndAlso Not IsNothing(Graphics) Then
+                    Graphics.DrawLine(New Pen(.HorizontalLineForeColor), .PageDetails.Margin.Left, Y, _
                                         .PageDetails.Margin.Right, Y)
                 End If
 
@@ -1162,8 +1331,17 @@ ex_missing_baseline:
         End Sub
 
         Public Sub VerticalLine(ByVal X As Integer, ByVal Top As Integer, ByVal Bottom As Integer)
-            Graphics.DrawLine(penLineColor, X, Top, X, Bottom)
+            Graphics.DrawLine(New Pen(Variables.VerticalLineForeColor), X, Top, X, Bottom)
         End Sub
+
+        ''' <summary>
+        ''' The Y of the top of a line of the data area.
+        ''' </summary>
+        Public Function LineTop(ByVal Line As Integer) As Integer
+            With Variables
+                Return .PageDetails.MarginWithHeader.Top + (Line * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+            End With
+        End Function
 
         Public Sub EraseStringData()
             With Variables
@@ -1231,7 +1409,6 @@ ex_missing_baseline:
                             If ts <> "" Then MaxHeight += 1
                         Next
 
-                        .NewTopLine(.PageDetails.Margin.Top + (Y + (GetFontBaseLine(.DataFont) + LINE_DISTANCE) * MaxHeight))
 
                         If .StringsToPrint Is Nothing Then .StringsToPrint = New Collection
                         ReDim Preserve .StringsToPrintPositions(0)
@@ -1323,13 +1500,22 @@ ex_missing_baseline:
                 Dim tmpBrush As SolidBrush
 
                 WordWrap = StringRemoveTerminatingSpace(Text, WordWrap)
-                Out_EndOfString = .DataFont.Height
+                Out_EndOfString = Y
 
-                tmpBrush = New SolidBrush(.DataForeColor)
+                tmpBrush = New SolidBrush(IIf(Fnt Is .ColumnNameFont, .ColumnNameForeColor, .DataForeColor))
                 If WordWrap <> WordWrapConstants.WordWrap Then
 
+                    tmpXLeft = X
                     PrepareStringAndLeftPos(Text, X, Fnt, Alignment, Width)
-                    Graphics.DrawString(Text, Fnt, tmpBrush, X, Y)
+                    If WordWrap = WordWrapConstants.DoNotWrap Then
+                        Graphics.DrawString(Text, Fnt, tmpBrush, X, Y)
+                    Else
+                        'Cut or ThreeDots: the text ends at the right of its column.
+                        Dim tFormat As New StringFormat(StringFormatFlags.NoWrap)
+                        tFormat.Trimming = IIf(WordWrap = WordWrapConstants.Cut, StringTrimming.Character, StringTrimming.EllipsisCharacter)
+                        X = Max(X, tmpXLeft)
+                        Graphics.DrawString(Text, Fnt, tmpBrush, New RectangleF(X, Y, tmpXLeft + Width - X, Fnt.Height), tFormat)
+                    End If
 
                 Else
                     'Prepare String for WordWrap:
@@ -1376,10 +1562,10 @@ ex_missing_baseline:
                         OddColumnsBackgroundColor)
                 Dim Cvar As Integer = 0
 
-                If .ColumnNameBackColor <> Color.Transparent Then
+                If DrawEvenColumnsBackground OrElse DrawOddColumnsBackground Then
                     Dim tX As Single = .PageDetails.MarginWithHeader.Left
                     For i As Integer = 0 To Columns.Count - 1
-                        Graphics.FillRectangle(New SolidBrush(GetCellColor(0, -1)), _
+                        Graphics.FillRectangle(New SolidBrush(IIf(i Mod 2 = 0, EvenColumnsBackgroundColor, OddColumnsBackgroundColor)), _
                                 tX, .PageDetails.MarginWithHeader.Top, _
                                 Columns.ColumnWidth(i), .DataFont.Height + 1)
                         tX += Columns.ColumnWidth(i)
@@ -1448,6 +1634,7 @@ ex_missing_baseline:
                         ThisFont = .DataFont
                     End If
 
+                    X = .PageDetails.MarginWithHeader.Left
                     For I = 0 To Columns.Count - 1
                         Y_Start = .PageDetails.MarginWithHeader.Top + _
                                             (GetFontBaseLine(.DataFont) _
@@ -1469,7 +1656,7 @@ ex_missing_baseline:
                             End With
                         Else
                             With .PageDetails
-
+                                Graphics.FillRectangle(ThisBrush, X, Y_Start + 1, Columns.ColumnWidth(I), Y_End - 2)
                                 DrawString(DataGet(Variables.Data, Row, Columns.FieldName(I), True), ThisFont, X, Y_Start, Columns.ColumnWidth(I),
                                             Columns.ColumnDataAlignment(I), Columns.WordWrap(I), X_End)
 
@@ -1483,11 +1670,11 @@ ex_missing_baseline:
                         X += Columns.ColumnWidth(I)
                     Next
 
-                    If .PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.Both Then
+                    If .PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.Both OrElse .PrintLines = PrintLineConstants.AfterColumnNamesAndVertical Then
                         X = .PageDetails.MarginWithHeader.Left
                         For g As Integer = 0 To Columns.Count - 1
                             X += Columns.ColumnWidth(g)
-                            VerticalLine(X, .PageDetails.MarginWithHeader.Top, ExpectedEndPos)
+                            VerticalLine(X, Y_Start, Y_Start + Y_End - 1)
 
                         Next g
 
