@@ -171,233 +171,279 @@ Public Class HKPrintPreview
     Private EndCloseButton As Single
     Private UserLang As LanguageConstants
 
+    ''' <summary>
+    ''' Makes the preview form with the 'Close' and 'Page' texts in the user's language.
+    ''' </summary>
+    Public Sub New()
+        frm = New frmPrintPreview
+        UserLang = GetUserLanguage()
+        frm.cmdClose.Text = GetTranslation(TextConstants.CloseText, UserLang)
+        frm.lblPage.Text = GetTranslation(TextConstants.PageText, UserLang)
+        SetCloseButtonWidth()
+    End Sub
+
     <Description("Shows the Print Preview dialog.")> _
     Public Sub Show()
+        frm.Show()
     End Sub
 
     <Description("Shows the Print Preview dialog modally.")> _
     Public Sub ShowDialog()
+        frm.ShowDialog()
     End Sub
 
     <Description("Gets or sets the backcolor for the Print Preview dialog.")> _
     Public Property BackColor() As Color
         Get
-            Return Nothing
+            Return frm.BackColor
         End Get
 
         Set(ByVal Value As Color)
+            frm.BackColor = Value
+            frm.ppc.BackColor = Value
         End Set
     End Property
 
     <Description("Gets or sets if a toolbar button is enabled.")> _
     Default Public Property ButtonEnabled(ByVal Index As Integer) As Boolean
         Get
-            Return True
+            Return frm.ToolBar1.Buttons(Index).Enabled
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.ToolBar1.Buttons(Index).Enabled = Value
         End Set
     End Property
 
     <Description("Gets or sets if a toolbar button is visible.")> _
     Public Property ButtonVisible(ByVal Index As Integer) As Boolean
         Get
-            Return True
+            Return frm.ToolBar1.Buttons(Index).Visible
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.ToolBar1.Buttons(Index).Visible = Value
         End Set
     End Property
 
     <Description("Gets or sets the text for the 'Close' button.")> _
     Public Property CloseButtonText() As String
         Get
-            Return ""
+            Return frm.cmdClose.Text
         End Get
 
         Set(ByVal Value As String)
+            frm.cmdClose.Text = Value
+            SetCloseButtonWidth()
         End Set
     End Property
 
     <Description("Gets or sets if the control box is visible.")> _
     Public Property ControlBox() As Boolean
         Get
-            Return True
+            Return frm.ControlBox
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.ControlBox = Value
         End Set
     End Property
 
     <Description("Gets or sets the document to display.")> _
     Public Property Document() As Printing.PrintDocument
         Get
-            Return Nothing
+            Return frm.ppc.Document
         End Get
 
         Set(ByVal Value As Printing.PrintDocument)
+            frm.ppc.Document = Value
         End Set
     End Property
 
     <Description("Gets or sets the font for the Print Preview dialog.")> _
     Public Property Font() As Font
         Get
-            Return Nothing
+            Return frm.Font
         End Get
 
         Set(ByVal Value As Font)
+            frm.Font = Value
+            SetCloseButtonWidth()
         End Set
     End Property
 
     <Description("Gets or sets the forecolor for the Print Preview dialog.")> _
     Public Property Forecolor() As Color
         Get
-            Return Nothing
+            Return frm.ForeColor
         End Get
 
         Set(ByVal Value As Color)
+            frm.ForeColor = Value
         End Set
     End Property
 
     <Description("Gets or sets the icon for the Print Preview dialog.")> _
     Public Property Icon() As Icon
         Get
-            Return Nothing
+            Return frm.Icon
         End Get
 
         Set(ByVal Value As Icon)
+            frm.Icon = Value
         End Set
     End Property
 
     <Description("Gets or sets the image list for the Print Preview dialog buttons.")> _
     Public Property ImageList() As ImageList
         Get
-            Return Nothing
+            Return frm.ToolBar1.ImageList
         End Get
 
         Set(ByVal Value As ImageList)
+            frm.ToolBar1.ImageList = Value
         End Set
     End Property
 
     <Description("Gets or sets the text for the 'Page' label.")> _
     Public Property PageText() As String
         Get
-            Return ""
+            Return frm.lblPage.Text
         End Get
 
         Set(ByVal Value As String)
+            frm.lblPage.Text = Value
         End Set
     End Property
 
     <Description("Gets or sets if the Dialog should be listed in Windows's taskbar.")> _
     Public Property ShowInTaskbar() As Boolean
         Get
-            Return True
+            Return frm.ShowInTaskbar
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.ShowInTaskbar = Value
         End Set
     End Property
 
     <Description("Gets or sets the Print Preview dialog title.")> _
     Public Property Title() As String
         Get
-            Return ""
+            Return frm.Text
         End Get
 
         Set(ByVal Value As String)
+            frm.Text = Value
         End Set
     End Property
 
     <Description("Gets or sets the total pages of the document.")> _
     Public Property TotalPages() As Integer
         Get
-            Return 0
+            Return CInt(frm.nudPage.Maximum)
         End Get
 
         Set(ByVal Value As Integer)
+            frm.nudPage.Maximum = Math.Max(Value, 1)
         End Set
     End Property
 
     <Description("Gets or sets the backcolor for the UpDown control.")> _
     Public Property UpDownBackColor() As Color
         Get
-            Return Nothing
+            Return frm.nudPage.BackColor
         End Get
 
         Set(ByVal Value As Color)
+            frm.nudPage.BackColor = Value
         End Set
     End Property
 
     <Description("Gets or sets if AntiAlias should be used.")> _
     Public Property UseAntiAlias() As Boolean
         Get
-            Return True
+            Return frm.ppc.UseAntiAlias
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.SetAntiAlias(Value)
         End Set
     End Property
 
     <Description("Gets or sets the WindowState of the Print Preview dialog.")> _
     Public Property WindowState() As FormWindowState
         Get
-            Return Nothing
+            Return frm.WindowState
         End Get
 
         Set(ByVal Value As FormWindowState)
+            frm.WindowState = Value
         End Set
     End Property
 
     <Description("Gets or sets the zoom factor (index of menu position) for a document.")> _
     Public Property Zoom() As Integer
         Get
-            Return Nothing
+            For Each tMenu As MenuItem In frm.cntMenuZoom.MenuItems
+                If tMenu.Checked Then Return tMenu.Index
+            Next
+            Return 0
         End Get
 
         Set(ByVal Value As Integer)
+            frm.cntMenuZoom.MenuItems(Value).PerformClick()
         End Set
     End Property
 
     <Description("Returns the number of 'Zoom' menu entries.")> _
     Public ReadOnly Property ZoomCount() As Integer
         Get
-            Return Nothing
+            Return frm.cntMenuZoom.MenuItems.Count
         End Get
     End Property
 
     <Description("Gets or sets the text for one menu entry.")> _
     Public Property ZoomText(ByVal Index As Integer) As String
         Get
-            Return vbNullString
+            Return frm.cntMenuZoom.MenuItems(Index).Text
         End Get
 
         Set(ByVal Value As String)
+            frm.cntMenuZoom.MenuItems(Index).Text = Value
         End Set
     End Property
 
     <Description("Gets or sets if one menu entry is accessible.")> _
     Public Property ZoomEnabled(ByVal Index As Integer) As Boolean
         Get
-            Return True
+            Return frm.cntMenuZoom.MenuItems(Index).Enabled
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.cntMenuZoom.MenuItems(Index).Enabled = Value
         End Set
     End Property
 
     <Description("Gets or sets if one menu entry is visible.")> _
     Public Property ZoomVisible(ByVal Index As Integer) As Boolean
         Get
-            Return True
+            Return frm.cntMenuZoom.MenuItems(Index).Visible
         End Get
 
         Set(ByVal Value As Boolean)
+            frm.cntMenuZoom.MenuItems(Index).Visible = Value
         End Set
     End Property
 
     <Description("Sets the width for the 'Close' button according to string length.")> _
     Private Sub SetCloseButtonWidth()
+        With frm.cmdClose
+            EndCloseButton = .Left + .Width
+            .Width = Math.Max(75, TextRenderer.MeasureText(.Text, .Font).Width + 16)
+            .Left = CInt(EndCloseButton) - .Width
+            frm.pnlPage.Left = .Left - frm.pnlPage.Width - 8
+        End With
     End Sub
 
 End Class
