@@ -22,14 +22,18 @@ Public Class HKRichTextBox : Inherits RichTextBox
 
 
 #Region "Handled Events"
-    Private Sub RTB_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub RTB_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown
         ' Document selection has changed.
+        MouseButtonDown = True
+        RaiseEvent Click(MouseButtonDown)
     End Sub
     Private Sub RTB_MouseEnter(ByVal sender As Object, ByVal e As EventArgs)
         ' Enable when Leave event enabled.
     End Sub
-    Private Sub RTB_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub RTB_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseUp
         ' Document selection has changed
+        MouseButtonDown = False
+        RaiseEvent Click(MouseButtonDown)
     End Sub 
 #End Region
 
@@ -106,7 +110,7 @@ Public Class HKRichTextBox : Inherits RichTextBox
         ' EM_FORMATRANGE rectangles are in twips, 1440 per inch, while PrintPageEventArgs bounds
         ' are in hundredths of an inch. One hundredth of an inch is 14.4 twips, so 100 becomes
         ' 1440.
-        Return 0
+        Return CInt(Value * 14.4)
     End Function
 
     ''' <summary>
@@ -121,8 +125,26 @@ Public Class HKRichTextBox : Inherits RichTextBox
     End Function
 
     Public Sub Print(Optional ByVal Preview As Boolean = False)
+        Print(Color.Black, 0, Preview)
     End Sub
+    ''' <summary>
+    ''' Prints the text (after the print dialog) or shows it in HKPrintPreview, framed by a
+    ''' margin line of MarginColor and MarginWidth when MarginWidth is above 0.
+    ''' </summary>
     Public Sub Print(ByVal MarginColor As Color, ByVal MarginWidth As Integer, ByVal Preview As Boolean)
+        vMarginColor = MarginColor
+        vMarginWidth = MarginWidth
+        PrintDocument1 = New PrintDocument
+
+        If Preview Then
+            Dim PPreview As New HKPrintPreview
+            PPreview.Document = PrintDocument1
+            PPreview.ShowDialog()
+        Else
+            Dim PDialog As New PrintDialog
+            PDialog.Document = PrintDocument1
+            If PDialog.ShowDialog() = DialogResult.OK Then PrintDocument1.Print()
+        End If
     End Sub
     ''' <summary>
     ''' Solves the FormatRange Bug.
@@ -137,27 +159,62 @@ Public Class HKRichTextBox : Inherits RichTextBox
         ' EM_FORMATRANGE only measures when wParam is zero and renders otherwise. It returns the
         ' index of the first character that did not fit, and that index becomes the start of the
         ' next page.
-        Return 0
+        Dim cr As CHARRANGE
+        cr.cpMin = charFrom
+        cr.cpMax = charTo
+
+        Dim fr As sFORMATRANGE
+        fr.chrg = cr
+        fr.rc = New Rectangle(HundredthInchToTwips(e.MarginBounds.Left), HundredthInchToTwips(e.MarginBounds.Top), _
+                              HundredthInchToTwips(e.MarginBounds.Right), HundredthInchToTwips(e.MarginBounds.Bottom))
+        fr.rcPage = New Rectangle(HundredthInchToTwips(e.PageBounds.Left), HundredthInchToTwips(e.PageBounds.Top), _
+                                  HundredthInchToTwips(e.PageBounds.Right), HundredthInchToTwips(e.PageBounds.Bottom))
+
+        Dim hdc As IntPtr = e.Graphics.GetHdc()
+        fr.hdc = hdc
+        fr.hdcTarget = hdc
+
+        Dim lParam As IntPtr = Marshal.AllocCoTaskMem(Marshal.SizeOf(fr))
+        Marshal.StructureToPtr(fr, lParam, False)
+        Dim wParam As IntPtr = IIf(measureOnly, IntPtr.Zero, New IntPtr(1))
+        Dim res As IntPtr
+        Try
+            res = SendMessage(Handle, EM_FORMATRANGE, wParam, lParam)
+        Finally
+            Marshal.FreeCoTaskMem(lParam)
+            e.Graphics.ReleaseHdc(hdc)
+        End Try
+        Return res.ToInt32()
     End Function
 
     ' Function for freeing up cached information held by RTB in Windows and unneeded cache information held by the control.
     Public Sub FormatRangeDone()
+        SendMessage(Handle, EM_FORMATRANGE, IntPtr.Zero, IntPtr.Zero)
     End Sub
 
     ' Handle the BeginPrint event of PrintDocument1.
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, _
-                                          ByVal e As PrintEventArgs)
+                                          ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+        m_nFirstChar = 0
     End Sub
 
     ' Handle the PrintPage event of PrintDocument1.
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, _
-                                         ByVal e As PrintPageEventArgs)
+                                         ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        If vMarginWidth > 0 Then
+            e.Graphics.DrawRectangle(New Pen(vMarginColor, vMarginWidth), e.MarginBounds)
+        End If
+
+        ' Render the next part of the text; what did not fit starts the next page.
+        m_nFirstChar = FormatRange(False, e, m_nFirstChar, TextLength)
+        e.HasMorePages = m_nFirstChar < TextLength
     End Sub
 
     ' Handle the EndPrint event of PrintDocument1.
     Private Sub PrintDocument1_EndPrint(ByVal sender As Object, _
-                                        ByVal e As PrintEventArgs)
+                                        ByVal e As PrintEventArgs) Handles PrintDocument1.EndPrint
         ' Clean up Time. Cache gets cleared!
+        FormatRangeDone()
     End Sub 
 #End Region
 
