@@ -137,6 +137,18 @@ Public Class PrintingTests
         Tall.PrintHeaderOnEachPage = False
         Assert.Equal(2, Render(Tall).Count)
         Assert.Equal(2, Tall.TotalPages)
+
+        ' Word-wrapped records take more lines; the pages counted beforehand are the pages printed.
+        Dim Wrapped As HKReport = MakeReport(40, "Customers", "")
+        Assert.Single(Render(Wrapped))
+        For Each Row As DataRow In Wrapped.Data.Tables(0).Rows
+            Row("City") = "A city with a name long enough to wrap"
+        Next
+        Wrapped.GetColumns(WordWrapConstants.WordWrap)
+        Wrapped.Columns.ColumnWidth(1) = 150
+        Dim Printed As Integer = Render(Wrapped).Count
+        Assert.Equal(Wrapped.TotalPages, Printed)
+        Assert.True(Printed >= 2)
     End Sub
 
     <Fact>

@@ -654,6 +654,7 @@ Public Class HKReport
                 If EndOfData > LastLineOfData Then LastLineOfData = EndOfData
                 X += vColumns.ColumnWidth(I)
             Next
+            LastLineOfData = Max(LastLineOfData, LastLine + GetRecordLines(RecordPosition) - 1)
 
 
             'Überprüfen, ob Ende vom Blatt erreicht --> abschliessen.
@@ -1067,7 +1068,7 @@ ex_missing_baseline:
         PrSettings.MinimumPage = 1
         VarRecordPosition = 0
         With Draw.Variables
-            'Same layout as PrintPage: line 0 holds the column names, a record takes one line.
+            'Same layout as PrintPage: line 0 holds the column names, then the lines of each record.
             SetPageMargins(PagesPrinted)
             LastDataRow = 1
             x = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
@@ -1075,10 +1076,11 @@ ex_missing_baseline:
             Do Until VarRecordPosition > vData.Tables(0).DefaultView.Count - 1 OrElse _
             VarRecordPosition = vData.Tables(0).DefaultView.Count
 
-                Select Case .PageDetails.MarginWithHeader.Height + x - ((LastDataRow + 1) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+                i = GetRecordLines(VarRecordPosition)
+                Select Case .PageDetails.MarginWithHeader.Height + x - ((LastDataRow + i) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
                     Case Is >= 0
                         VarRecordPosition += 1
-                        LastDataRow += 1
+                        LastDataRow += i
 
                     Case Else
                         'Existing contents spills into footer.
@@ -1090,6 +1092,30 @@ ex_missing_baseline:
 
             Return PagesPrinted
         End With
+    End Function
+
+    ''' <summary>
+    ''' The lines a record takes: one, or more where a word-wrapped column needs them (the same
+    ''' wrapping as ReportGfxRoutines.DrawString).
+    ''' </summary>
+    Private Function GetRecordLines(ByVal RecordPosition As Integer) As Integer
+        Dim I, Lines As Integer
+        Dim tText As String
+        GetRecordLines = 1
+        For I = 0 To vColumns.Count - 1
+            If vColumns.WordWrap(I) = WordWrapConstants.WordWrap Then
+                Lines = 1
+                tText = ""
+                For Each Word As String In Split(DataGet(vData, RecordPosition, vColumns.FieldName(I), True), " ")
+                    If tText <> "" AndAlso GetStringSize(tText & " " & Word, Draw.Variables.DataFont).Width > vColumns.ColumnWidth(I) Then
+                        Lines += 1
+                        tText = ""
+                    End If
+                    tText &= " " & Word
+                Next
+                GetRecordLines = Max(GetRecordLines, Lines)
+            End If
+        Next
     End Function
 
     Private Sub PrinterSettingsToDocument(ByRef PrDoc As PrintDocument, ByVal PrSettings As PrinterSettings)
@@ -1524,12 +1550,13 @@ ex_missing_baseline:
 
                     For I = 0 To tmpArray.Length - 1
 
-                        While Graphics.MeasureString(tmpStrings & " " & tmpArray(I), Fnt).Width > Width
+                        While GetStringSize(tmpStrings & " " & tmpArray(I), Fnt).Width > Width
                             If tmpStrings = "" Then Exit While
 
-                            PrepareStringAndLeftPos(tmpStrings, X, Fnt, Alignment, Width)
+                            tmpVar = X
+                            PrepareStringAndLeftPos(tmpStrings, tmpVar, Fnt, Alignment, Width)
 
-                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, X, Out_EndOfString)
+                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, tmpVar, Out_EndOfString)
 
                             tmpStrings = ""
 
@@ -1540,6 +1567,7 @@ ex_missing_baseline:
 
                     Next I
                     'Last Time always Print.
+                    PrepareStringAndLeftPos(tmpStrings, X, Fnt, Alignment, Width)
                     Graphics.DrawString(tmpStrings, Fnt, tmpBrush, X, Out_EndOfString)
 
                 End If
@@ -1640,7 +1668,7 @@ ex_missing_baseline:
                                             (GetFontBaseLine(.DataFont) _
                                             + LINE_DISTANCE) * (LastLine)
 
-                        Y_End = GetFontBaseLine(.DataFont) + LINE_DISTANCE + 1
+                        Y_End = (GetFontBaseLine(.DataFont) + LINE_DISTANCE) * (Max(ExpectedEndPos, LastLine) - LastLine + 1) + 1
 
                         Dim ThisBrush As SolidBrush = New SolidBrush(Me.GetCellColor(Row + 1, _
                                                 I + 1))
@@ -1665,7 +1693,6 @@ ex_missing_baseline:
 
                         End If
 
-                        If X_End > ExpectedEndPos Then ExpectedEndPos = X_End + 1
 
                         X += Columns.ColumnWidth(I)
                     Next
