@@ -96,10 +96,16 @@ Namespace ADODB
             Sqlite.ReadOnly = (Mode And ConnectModeEnum.adModeReadWrite) = ConnectModeEnum.adModeRead
             Sqlite.DefaultTimeout = GetTimeout()
             Db = New SqliteConnection(Sqlite.ToString)
-            Db.Open()
-            If (Mode And ConnectModeEnum.adModeShareExclusive) = ConnectModeEnum.adModeShareExclusive Then
-                Execute("PRAGMA locking_mode=EXCLUSIVE; BEGIN EXCLUSIVE; COMMIT")
-            End If
+            Try
+                Db.Open()
+                If (Mode And ConnectModeEnum.adModeShareExclusive) = ConnectModeEnum.adModeShareExclusive Then
+                    Execute("PRAGMA locking_mode=EXCLUSIVE; BEGIN EXCLUSIVE; COMMIT")
+                End If
+            Catch
+                ' A failed open leaves the connection closed, so it holds no lock on the file.
+                Close()
+                Throw
+            End Try
         End Sub
 
         Public Sub Close()
@@ -194,6 +200,8 @@ Namespace ADODB
                     Return Reader.RecordsAffected
                 End Using
             Finally
+                ' An undisposed command keeps the file open (and locked) after Close.
+                If Cn.Running IsNot Nothing Then Cn.Running.Dispose()
                 Cn.Running = Nothing
             End Try
         End Function
