@@ -1,6 +1,3 @@
-Imports System.Linq
-Imports System.Reflection
-
 Public Class DialogTests
 
     ''' <summary>

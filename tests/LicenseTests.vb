@@ -1,7 +1,3 @@
-Imports System.Globalization
-Imports System.Reflection
-Imports System.Threading
-
 Public Class LicenseTests
 
     Private Shared Function SharedField(ByVal Name As String) As FieldInfo
@@ -14,7 +10,7 @@ Public Class LicenseTests
     ''' A form that the click leaves open is closed by code and Nothing is returned.
     ''' </summary>
     Private Shared Function ShowAbout(ByVal Culture As String, ByVal CloseButton As String, ByVal Action As Action) As frmAbout
-        Dim OldCulture As CultureInfo = Thread.CurrentThread.CurrentUICulture
+        Dim OldCulture As CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
         Dim Shown As frmAbout = Nothing
         Dim Clicked As Boolean
         Dim Closer As New Windows.Forms.Timer With {.Interval = 200}
@@ -33,13 +29,13 @@ Public Class LicenseTests
                                         End If
                                     Next
                                 End Sub
-        Thread.CurrentThread.CurrentUICulture = New CultureInfo(Culture)
+        Threading.Thread.CurrentThread.CurrentUICulture = New CultureInfo(Culture)
         Try
             Closer.Start()
             Action()
         Finally
             Closer.Dispose()
-            Thread.CurrentThread.CurrentUICulture = OldCulture
+            Threading.Thread.CurrentThread.CurrentUICulture = OldCulture
         End Try
         Return Shown
     End Function
@@ -88,20 +84,20 @@ Public Class LicenseTests
 
     <Fact>
     Public Sub TransPicksTheUsersLanguageOrEnglish()
-        Dim OldCulture As CultureInfo = Thread.CurrentThread.CurrentUICulture
+        Dim OldCulture As CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
         Dim Texts As New License.Trans
         Try
             For Each Expected As String() In New String()() {New String() {"fr-FR", "Fermer"}, New String() {"zh-TW", "關閉"},
                                                             New String() {"zh-CN", "关闭"}, New String() {"ja-JP", "閉じる"},
                                                             New String() {"el-GR", "Κλείσιμο"}, New String() {"sv-SE", "Close"}}
-                Thread.CurrentThread.CurrentUICulture = New CultureInfo(Expected(0))
+                Threading.Thread.CurrentThread.CurrentUICulture = New CultureInfo(Expected(0))
                 Texts.LoadTranslation()
                 Assert.Equal(Expected(1), Texts.GetTranslation("cmdClose2"))
             Next
             Assert.Equal("This copy is not licensed.", Texts.GetTranslation("notlicensed"))
             Assert.Equal("", Texts.GetTranslation("NoSuchControl"))
         Finally
-            Thread.CurrentThread.CurrentUICulture = OldCulture
+            Threading.Thread.CurrentThread.CurrentUICulture = OldCulture
         End Try
     End Sub
 

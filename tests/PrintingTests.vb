@@ -1,8 +1,3 @@
-Imports System.Data
-Imports System.Drawing.Printing
-Imports System.Globalization
-Imports System.Threading
-
 ''' <summary>
 ''' HKReport, HKPrintPreview and HKRichTextBox. Needs the PDF printer stand-in
 ''' (scripts/setup-pdf-printer.sh) as the default printer.
@@ -193,10 +188,10 @@ Public Class PrintingTests
 
     <Fact>
     Public Sub HKPrintPreviewPassesItsPropertiesToTheFormAndItsControlsWork()
-        Dim Culture As CultureInfo = Thread.CurrentThread.CurrentUICulture
-        Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE")
+        Dim Culture As CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Threading.Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE")
         Dim Preview As New HKPrintPreview
-        Thread.CurrentThread.CurrentUICulture = Culture
+        Threading.Thread.CurrentThread.CurrentUICulture = Culture
         Assert.Equal("Schließen", Preview.CloseButtonText)
         Assert.Equal("Seite", Preview.PageText)
 

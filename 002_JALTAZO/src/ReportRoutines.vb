@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 
 ''' <summary>
 ''' String, array, colour and data routines of HKReport.
