@@ -116,7 +116,6 @@ Public Class DatabaseTests
         Dim Db As HKSdb = OpenTestDB()
         Assert.Equal(HKSdb.JALTAZODatabaseErrors.OK, Db.OpenDB("EN", "", "", "", False, dbOpenExclusive:=True))
         Dim Other As HKSdb = OpenTestDB()
-        Other.CommandTimeout = 1
         Assert.Equal(HKSdb.JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE, Other.OpenDB("", "EN", "", "", "", False, False, ShowErrorMessage:=False))
         Db.CloseDB()
         Assert.Equal(HKSdb.JALTAZODatabaseErrors.OK, Db.OpenDB("EN", "", "", "", False, dbReadOnly:=True))

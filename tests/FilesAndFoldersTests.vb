@@ -31,6 +31,14 @@ Public Class FilesAndFoldersTests
         Assert.Equal(".hidden.txt,a.txt,c.txtx,ro.txt", Names(ReadFromDrive.ReadFiles(Folder, "*.txt,*.t*", False, False, True, False, False, False, False, False)))
         Assert.Equal(".hdir,sub", Names(ReadFromDrive.ReadFiles(Folder, "*", False, True, False, False, False, False, False, False)))
         Assert.Equal(0, ReadFromDrive.ReadFiles(Path.Combine(Folder, "missing"), "*", False, False, True, False, False, False, False, False).Count)
+        ' Names that differ by case only are different files and folders.
+        Dim Cased As String = Path.Combine(Folder, "sub")
+        For Each Name As String In {"File.txt", "file.txt", "FILE.TXT"}
+            File.WriteAllText(Path.Combine(Cased, Name), Name)
+        Next
+        Directory.CreateDirectory(Path.Combine(Cased, "Deeper"))
+        Assert.Equal("FILE.TXT,File.txt,file.txt", Names(ReadFromDrive.ReadFiles(Cased, "*,*.txt", False, False, True, False, False, False, False, False)))
+        Assert.Equal("Deeper,deeper", Names(ReadFromDrive.ReadFiles(Cased, "*", False, True, False, False, False, False, False, False)))
     End Sub
 
     <Fact>

@@ -48,6 +48,19 @@ Public Class NumericRoutinesTests
     End Sub
 
     <Fact>
+    Public Sub GetRestDividesBy10WithoutDividerSoALoopGivesEachDigit()
+        Dim Result As Long = 1234
+        Dim Digits As String = ""
+        For I As Integer = 1 To 4
+            Digits &= NumericRoutines.GetRest(Result, , Result)
+        Next
+        Assert.Equal("4321", Digits)
+        Assert.Equal(0L, Result)
+        Assert.Equal(2L, NumericRoutines.GetRest(17, 5, Result))
+        Assert.Equal(3L, Result)
+    End Sub
+
+    <Fact>
     Public Sub CalculatePercentageAndValueEqualsEnumValue()
         Assert.Equal(12.5F, NumericRoutines.CalculatePercentage(25, 200))
         Assert.True(NumericRoutines.ValueEqualsEnumValue(7, 4))

@@ -39,7 +39,7 @@ Public Class NumericRoutines
     ''' <returns>A long integer, which will be the rest from the division.</returns>
     ''' <remarks>The most common use for this function is, that it returns the rest from a division. It can also be used for each digit of an integer, when the divisor and the divident of the function are the same. You just have to loop this function with your integer until the rest and the result of this function equals 0.</remarks>
     <System.ComponentModel.Description("Returns the result and the rest from a division")> _
-    Public Shared Function GetRest(Optional ByVal divisor As Long = 0, Optional ByVal Divider As Long = 1, Optional ByRef Result As Long = 0) As Long
+    Public Shared Function GetRest(Optional ByVal divisor As Long = 0, Optional ByVal Divider As Long = 10, Optional ByRef Result As Long = 0) As Long
         'Test for Zero first, if the divisor equals zero, just return it.
         If divisor = 0 Then Return 0
         'Declare Variables

@@ -29,9 +29,9 @@ Public Class ReadFromDrive
 #Region "Public Methods"
 
     Private Shared Sub AddFoundFile(ByVal FileName As String, ByVal TheseFileAttributes As System.IO.FileAttributes, ByVal VB6Mode As Boolean, ByRef ThisColl As Microsoft.VisualBasic.Collection, ByVal AddDirectories As Boolean)
-        ' A file that matches two patterns is added once only.
-        If AddFoundFile(FileName, TheseFileAttributes, VB6Mode, AddDirectories) AndAlso Not ThisColl.Contains(FileName) Then
-            ThisColl.Add(FileName, FileName)
+        ' A file that matches two patterns is added once only; names that differ by case are different files.
+        If AddFoundFile(FileName, TheseFileAttributes, VB6Mode, AddDirectories) AndAlso Not ThisColl.Cast(Of String)().Contains(FileName) Then
+            ThisColl.Add(FileName)
         End If
     End Sub
 

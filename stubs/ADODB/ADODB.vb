@@ -62,7 +62,8 @@ Namespace ADODB
     ''' An open connection to the SQLite file named by "Data Source" (a missing file is created, as
     ''' SQLite does). Mode read only opens the file read only; share exclusive keeps SQLite's lock
     ''' until Close, which keeps other connections out (read only: keeps other writers out).
-    ''' CommandTimeout 0 waits (nearly) without end, as in ADO.
+    ''' CommandTimeout 0 waits (nearly) without end, as in ADO; opening a file that another
+    ''' connection holds fails at once, as the Access engine refuses it.
     ''' </summary>
     Public Class Connection
 
@@ -94,7 +95,7 @@ Namespace ADODB
             Dim Sqlite As New SqliteConnectionStringBuilder
             Sqlite.DataSource = CStr(Parts("Data Source"))
             Sqlite.ReadOnly = (Mode And ConnectModeEnum.adModeReadWrite) = ConnectModeEnum.adModeRead
-            Sqlite.DefaultTimeout = GetTimeout()
+            Sqlite.DefaultTimeout = 0
             Db = New SqliteConnection(Sqlite.ToString)
             Try
                 Db.Open()
