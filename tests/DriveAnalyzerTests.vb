@@ -12,9 +12,11 @@ Public Class DriveAnalyzerTests
                 If TypeOf ThisControl Is HKListBox Then Files = CType(ThisControl, HKListBox)
                 If TypeOf ThisControl Is StatusBar Then Status = CType(ThisControl, StatusBar)
             Next
+            Main.Show()
             Folders.Path = Folder
             Assert.Equal(6, Files.ListCount)
             Assert.Equal("6 files", Status.Panels(0).Text)
+            Assert.True(ListAndComboBoxTests.ShowsText(Files, 5))
         End Using
     End Sub
 

@@ -121,6 +121,49 @@ Public Class ListAndComboBoxTests
         Assert.Equal({1}, lst.CheckedIndices)
     End Sub
 
+    ''' <summary>
+    ''' The row of item Index as the screen shows it.
+    ''' </summary>
+    Friend Shared Function Shown(ByVal lst As ListBox, ByVal Index As Integer) As Bitmap
+        Dim Row As Rectangle = lst.RectangleToScreen(lst.GetItemRectangle(Index))
+        Dim Bmp As New Bitmap(Row.Width, Row.Height)
+        Using g As Graphics = Graphics.FromImage(Bmp)
+            g.CopyFromScreen(Row.Location, Point.Empty, Row.Size)
+        End Using
+        Return Bmp
+    End Function
+
+    ''' <summary>
+    ''' Whether the row of item Index shows more than its back colour across its middle.
+    ''' </summary>
+    Friend Shared Function ShowsText(ByVal lst As ListBox, ByVal Index As Integer) As Boolean
+        Dim Row As Bitmap = Shown(lst, Index)
+        Dim Back As Integer = Row.GetPixel(Row.Width - 2, Row.Height \ 2).ToArgb()
+        Return Enumerable.Range(0, Row.Width).Any(Function(x) Row.GetPixel(x, Row.Height \ 2).ToArgb() <> Back)
+    End Function
+
+    <Fact>
+    Public Sub AnHKListBoxOnScreenDrawsWhatIsAddedOrRemoved()
+        Using Frm As New Form
+            Dim lst As New HKListBox With {.Dock = DockStyle.Fill}
+            Frm.Controls.Add(lst)
+            Frm.Show()
+            For Each Back As Color In {Color.Red, Color.Lime, Color.Blue}
+                lst.AddItem(Back.Name, Back, lst.Font)
+            Next
+            Assert.Equal(Color.Blue.ToArgb(), Shown(lst, 2).GetPixel(100, 5).ToArgb())
+            lst.RemoveItem(0)
+            Assert.Equal({Color.Lime.ToArgb(), Color.Blue.ToArgb()}, {Shown(lst, 0).GetPixel(100, 5).ToArgb(), Shown(lst, 1).GetPixel(100, 5).ToArgb()})
+            Dim Big As New Font(lst.Font.FontFamily, 16)
+            lst.AddItem("big", Big)
+            Assert.True(lst.GetItemHeight(2) > Big.Height)
+            lst.Items.Insert(1, "yellow", False, Color.Yellow)
+            Assert.Equal({Color.Yellow.ToArgb(), Color.Blue.ToArgb()}, {Shown(lst, 1).GetPixel(100, 5).ToArgb(), Shown(lst, 2).GetPixel(100, 5).ToArgb()})
+            lst.Items.AddRange(New Object() {"range"})
+            Assert.True(ShowsText(lst, 4))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AnIndexOutOfRangeIsRefusedOrStandsForTheListBox()
         Dim lst As New HKListBox
@@ -217,6 +260,15 @@ Public Class ListAndComboBoxTests
         cmb.RemoveItemsByItemData(10)
         Assert.Equal(1, cmb.ListCount)
         Assert.Equal("long", cmb.ItemTag(0))
+
+        ' Insert stores the item with its attributes; RemoveItem(Item) removes the first entry equal to it
+        cmb.Items.Insert(0, "Kiwi", Color.Green, 30, 0, "green")
+        Assert.Equal({Color.Green, cmb.BackColor}, {cmb(0), cmb(1)})
+        Assert.Equal({"green", "long"}, {cmb.ItemTag(0), cmb.ItemTag(1)})
+        Assert.Equal(30L, cmb.ItemData(0))
+        cmb.RemoveItem("Banana")
+        Assert.Equal(New Object() {"Kiwi"}, {cmb.Items.Item(0)})
+        Assert.Equal(1, cmb.ListCount)
     End Sub
 
     <Fact>

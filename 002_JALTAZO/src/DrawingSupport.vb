@@ -120,7 +120,7 @@ Friend Class DrawingSupport
         Dim ImageIndex As Integer
         Dim CheckBoxPt, ImagePt, TextPt As Point
 
-        ' nothing to draw (also while an item is added and its attributes are not yet stored)
+        ' nothing to draw
         If e.Index < 0 OrElse e.Index >= vSender.Items.Count Then Exit Sub
 
         CheckGFXMode()

@@ -721,14 +721,9 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
    If Index >= 0 AndAlso Index <= vItems.Count Then
 
-     GetMyBaseItems.Insert(Index, Item)
-
-     vItems.BackColor(Index) = BackColor
-     vItems.ForeColor(Index) = ForeColor
-     vItems.Font(Index) = Font
-     vItems.ItemData(Index) = ItemData
-     vItems.ImageIndex(Index) = ImageIndex
-     vItems.Tag(Index) = Tag
+     ' the base holds ItemObjects, as intAddItem adds them
+     GetMyBaseItems.Insert(Index, New ItemObject With {.Item = Item, .BackColor = BackColor, _
+       .ForeColor = ForeColor, .Font = Font, .ItemData = ItemData, .ImageIndex = ImageIndex, .Tag = Tag})
 
    End If
 
@@ -944,7 +939,9 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
    ' remove an entry from the collection
    Public Sub Remove(ByVal Item As Object)
-     vOwner.GetMyBaseItems.Remove(Item)
+     For i As Integer = 0 To Count - 1
+       If Object.Equals(Me.Item(i), Item) Then RemoveAt(i) : Exit Sub
+     Next
    End Sub
 
 

@@ -623,9 +623,12 @@ Public Class HKListBox
         Private Function internalAdd(ByVal Item As Object, ByVal BackColor As Color, ByVal ForeColor As Color, ByVal Font As Font, ByVal CheckState As CheckState, ByVal ItemData As Long, ByVal ImageIndex As Integer, ByVal Tag As String) As Integer
             Dim Index As Integer
 
+            ' The base measures and paints the new item only once its attributes are stored.
+            vOwner.BeginUpdate()
             RaiseEvent iAdd(Item, Index)
             internalInsert(Index, Item, False, BackColor, ForeColor, Font, ItemData, ImageIndex, Tag, False)
             CheckStateList(Index) = CheckState
+            vOwner.EndUpdate()
             Return Index
         End Function
 
@@ -670,8 +673,10 @@ Public Class HKListBox
         End Function
 
         Public Sub AddRange(ByVal Items As ListBox.ObjectCollection)
+            vOwner.BeginUpdate()
             RaiseEvent iAddRangeCollection(Items)
             PrepareCollections(vOwner.GetMyBaseItems.Count - 1)
+            vOwner.EndUpdate()
         End Sub
 
         Public Sub AddRange(ByVal Items As ListBox.ObjectCollection, ByVal Checked() As Boolean)
@@ -679,8 +684,10 @@ Public Class HKListBox
         End Sub
 
         Public Sub AddRange(ByVal Items() As Object)
+            vOwner.BeginUpdate()
             RaiseEvent iAddRange(Items)
             PrepareCollections(vOwner.GetMyBaseItems.Count - 1)
+            vOwner.EndUpdate()
         End Sub
 
         Public Sub AddRange(ByVal Items As ListBox.ObjectCollection, ByVal CheckStates() As CheckState)
@@ -732,7 +739,6 @@ Public Class HKListBox
         ''' also inserted in the base, otherwise the base already holds it there.
         ''' </summary>
         Private Sub internalInsert(ByVal Index As Integer, ByVal Item As Object, ByVal Checked As Boolean, ByVal BackColor As Color, ByVal ForeColor As Color, ByVal Font As Font, ByVal ItemData As Long, ByVal ImageIndex As Integer, ByVal Tag As String, ByVal InsertItem As Boolean)
-            If InsertItem Then RaiseEvent iInsert(Index, Item)
             BackColorList.Insert(Index, BackColor)
             CheckStateList.Insert(Index, Convert.CheckedToCheckState(Checked))
             ForeColorList.Insert(Index, ForeColor)
@@ -740,6 +746,7 @@ Public Class HKListBox
             ImageIndexList.Insert(Index, ImageIndex)
             ItemDataList.Insert(Index, ItemData)
             TagList.Insert(Index, Tag)
+            If InsertItem Then RaiseEvent iInsert(Index, Item)
         End Sub
 
         Public Sub Insert(ByVal Index As Integer, ByVal Item As Object, ByVal CheckState As CheckState, Optional ByVal ItemData As Long = -1, Optional ByVal ImageIndex As Integer = -1, Optional ByVal Tag As String = "")
@@ -811,7 +818,6 @@ Public Class HKListBox
         End Sub
 
         Public Sub RemoveAt(ByVal Index As Integer)
-            RaiseEvent iRemoveAt(Index)
             BackColorList.RemoveAt(Index)
             CheckStateList.RemoveAt(Index)
             ForeColorList.RemoveAt(Index)
@@ -819,6 +825,7 @@ Public Class HKListBox
             ImageIndexList.RemoveAt(Index)
             ItemDataList.RemoveAt(Index)
             TagList.RemoveAt(Index)
+            RaiseEvent iRemoveAt(Index)
         End Sub
 
         Friend ReadOnly Property CheckedIndices() As List(Of Integer)
