@@ -87,6 +87,17 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
+    Public Sub PrintingAfterThePrintDialogScalesThePagesAsTheStandardPrinterDoes()
+        Dim Doc As PrintDocument = MakeReport(30, "Customers", "").Preview(MakeData(30), False, False)
+        Dim Scales As New List(Of String)
+        AddHandler Doc.PrintPage, Sub(s, e) Scales.Add(e.Graphics.PageUnit & " " & e.Graphics.Transform.Elements(0))
+        Doc.Print()
+        Doc.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController) ' as the print dialog leaves it
+        Doc.Print()
+        Assert.Equal(Scales(0), Scales(1))
+    End Sub
+
+    <Fact>
     Public Sub PreviewShowsTheLandscapeDocumentInHKPrintPreviewUnlessShowPreviewIsFalse()
         Dim Report As HKReport = MakeReport(60, "Customers", "$CURRENT_PAGE$")
         Dim Shown As frmPrintPreview = Nothing

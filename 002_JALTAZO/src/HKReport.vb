@@ -572,7 +572,7 @@ Public Class HKReport
     ''' agree. Preview graphics are left as they are.
     ''' </summary>
     Private Shared Sub CheckPrinterGraphics(ByVal PDoc As PrintDocument, ByVal Grph As Graphics)
-        If Environment.OSVersion.Platform = PlatformID.Unix AndAlso TypeOf PDoc.PrintController Is StandardPrintController Then
+        If Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not PDoc.PrintController.IsPreview Then
             Grph.PageUnit = GraphicsUnit.Point
             Grph.ResetTransform()
             Grph.ScaleTransform(0.72F, 0.72F)
