@@ -248,6 +248,22 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
+    Public Sub ThePreviewsPrintButtonPrintsThePagesToThePrinterNotBackIntoThePreview()
+        Dim Doc As PrintDocument = MakeReport(30, "Customers", "").Preview(MakeData(30), False, False)
+        Dim Previewed As New List(Of Boolean)
+        AddHandler Doc.PrintPage, Sub(s, e) Previewed.Add(Doc.PrintController.IsPreview)
+        Dim Preview As New HKPrintPreview
+        Preview.Document = Doc
+        Preview.Show()
+        Dim Frm As frmPrintPreview = Application.OpenForms.OfType(Of frmPrintPreview).Last
+        Application.DoEvents()
+        Dim Click As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Click.Invoke(Frm.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(Frm.cmdPrint)})
+        Frm.Close()
+        Assert.Equal(New Boolean() {True, False}, Previewed.ToArray)
+    End Sub
+
+    <Fact>
     Public Sub HKRichTextBoxRaisesClickWithTheMouseButtonState()
         Dim Box As New ClickRichTextBox
         Dim States As New List(Of Boolean)

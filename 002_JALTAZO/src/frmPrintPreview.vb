@@ -29,6 +29,7 @@ Friend Class frmPrintPreview
 
     Private Sub PrintDocument()
         If ppc.Document Is Nothing Then Exit Sub
+        If ppc.Document.PrintController.IsPreview Then ppc.Document.PrintController = New StandardPrintController
         ppc.Document.Print()
     End Sub
 
