@@ -87,6 +87,17 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
+    Public Sub PrintingAfterThePrintDialogScalesThePagesAsTheStandardPrinterDoes()
+        Dim Doc As PrintDocument = MakeReport(30, "Customers", "").Preview(MakeData(30), False, False)
+        Dim Scales As New List(Of String)
+        AddHandler Doc.PrintPage, Sub(s, e) Scales.Add(e.Graphics.PageUnit & " " & e.Graphics.Transform.Elements(0))
+        Doc.Print()
+        Doc.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController) ' as the print dialog leaves it
+        Doc.Print()
+        Assert.Equal(Scales(0), Scales(1))
+    End Sub
+
+    <Fact>
     Public Sub PreviewShowsTheLandscapeDocumentInHKPrintPreviewUnlessShowPreviewIsFalse()
         Dim Report As HKReport = MakeReport(60, "Customers", "$CURRENT_PAGE$")
         Dim Shown As frmPrintPreview = Nothing
@@ -234,6 +245,22 @@ Public Class PrintingTests
 
         Frm.cmdClose.PerformClick()
         Assert.False(Frm.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ThePreviewsPrintButtonPrintsThePagesToThePrinterNotBackIntoThePreview()
+        Dim Doc As PrintDocument = MakeReport(30, "Customers", "").Preview(MakeData(30), False, False)
+        Dim Previewed As New List(Of Boolean)
+        AddHandler Doc.PrintPage, Sub(s, e) Previewed.Add(Doc.PrintController.IsPreview)
+        Dim Preview As New HKPrintPreview
+        Preview.Document = Doc
+        Preview.Show()
+        Dim Frm As frmPrintPreview = Application.OpenForms.OfType(Of frmPrintPreview).Last
+        Application.DoEvents()
+        Dim Click As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Click.Invoke(Frm.ToolBar1, New Object() {New ToolBarButtonClickEventArgs(Frm.cmdPrint)})
+        Frm.Close()
+        Assert.Equal(New Boolean() {True, False}, Previewed.ToArray)
     End Sub
 
     <Fact>
