@@ -269,6 +269,44 @@ Public Class ListAndComboBoxTests
         cmb.RemoveItem("Banana")
         Assert.Equal(New Object() {"Kiwi"}, {cmb.Items.Item(0)})
         Assert.Equal(1, cmb.ListCount)
+
+        ' RemoveItemsByValue removes each entry equal to the value, not only the same instance
+        cmb.AddItem(5)
+        cmb.AddItem(New String("Kiwi".ToCharArray()))
+        cmb.RemoveItemsByValue(5)
+        cmb.RemoveItemsByValue("Kiwi")
+        Assert.Equal(0, cmb.ListCount)
+    End Sub
+
+    <Fact>
+    Public Sub AnOwnerDrawnHKComboBoxShowsEachItemsColoursFontAndImage()
+        Using Frm As New Form
+            Dim cmb As New HKComboBox With {.DropDownStyle = ComboBoxStyle.Simple, .Size = New Size(200, 120), .ImageList = MakeImages()}
+            cmb.DrawMode = DrawMode.OwnerDrawFixed
+            cmb.AddItem("Apple", Color.Yellow, Color.Red, New Font(cmb.Font.FontFamily, 14, FontStyle.Bold), 0, 1)
+            cmb.AddItem("Banana", Color.Lime, cmb.Font)
+            Frm.Controls.Add(cmb)
+            Frm.Show()
+            Application.DoEvents()
+            Dim Screen As New Bitmap(cmb.Width, cmb.Height)
+            Using g As Graphics = Graphics.FromImage(Screen)
+                g.CopyFromScreen(cmb.PointToScreen(Point.Empty), Point.Empty, cmb.Size)
+            End Using
+            Dim Seen As New HashSet(Of Integer)
+            For x As Integer = 0 To Screen.Width - 1
+                For y As Integer = 0 To Screen.Height - 1
+                    Seen.Add(Screen.GetPixel(x, y).ToArgb())
+                Next
+            Next
+            For Each Expected As Color In {Color.Yellow, Color.Red, Color.Blue, Color.Lime}
+                Assert.Contains(Expected.ToArgb(), Seen)
+            Next
+            ' Apple's text is red and in its own, larger font
+            Dim RedColumns As Integer = Enumerable.Range(0, Screen.Width).Count(Function(x) Enumerable.Range(0, Screen.Height).Any(Function(y) Screen.GetPixel(x, y).ToArgb() = Color.Red.ToArgb()))
+            Using g As Graphics = cmb.CreateGraphics()
+                Assert.True(RedColumns > g.MeasureString("Apple", cmb.Font, PointF.Empty, StringFormat.GenericTypographic).Width)
+            End Using
+        End Using
     End Sub
 
     <Fact>

@@ -178,7 +178,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    For i = Me.Items.Count - 1 To 0 Step -1
 
      If IsNothing(Me.Items.Item(i)) Then : Me.Items.RemoveAt(i)
-     ElseIf Me.Items.Item(i) Is Value Then : Me.Items.RemoveAt(i)
+     ElseIf Object.Equals(Me.Items.Item(i), Value) Then : Me.Items.RemoveAt(i)
      End If
 
    Next
@@ -595,7 +595,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
    If Me.imgs Is Nothing Then
      e.ItemHeight = e.ItemHeight + 4
    Else
-     e.ItemHeight = e.ItemHeight + 4
+     e.ItemHeight = Math.Max(e.ItemHeight, Me.imgs.ImageSize.Height) + 4
    End If
 
  End Sub
@@ -624,8 +624,13 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
      TextAlignment = DrawSupp.GetStringAlignmentFromVerticalAlignment(vTextAlign)
 
-     ' clear the old background, selected items get the selection colors
+     ' clear the old background, selected items get the selection colors, the others their own
      .DrawBackground()
+     If (.State And DrawItemState.Selected) = 0 Then
+       Using BackBrush As New SolidBrush(vItems.BackColor(.Index))
+         .Graphics.FillRectangle(BackBrush, .Bounds)
+       End Using
+     End If
 
      ' draw the image
      If Not imgs Is Nothing AndAlso vItems.ImageIndex(.Index) >= 0 Then
@@ -634,9 +639,10 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
      End If
 
      ' draw the text next to the image
-     Using TextFormat As New StringFormat, TextBrush As New SolidBrush(.ForeColor)
+     Using TextFormat As New StringFormat, TextBrush As New SolidBrush( _
+       If((.State And DrawItemState.Selected) = 0, vItems.ForeColor(.Index), .ForeColor))
        TextFormat.LineAlignment = TextAlignment
-       .Graphics.DrawString(Me.GetItemText(GetMyBaseItems.Item(.Index)), .Font, TextBrush, _
+       .Graphics.DrawString(Me.GetItemText(GetMyBaseItems.Item(.Index)), vItems.Font(.Index), TextBrush, _
          New RectangleF(.Bounds.Left + vImageBorder, .Bounds.Top, _
          .Bounds.Width - vImageBorder, .Bounds.Height), TextFormat)
      End Using
