@@ -154,6 +154,7 @@ Imports ADODB
                 Count += 1000
             End While
             ' Clean up safety.
+            If File.Exists(System.IO.Path.Combine(StatusFilePath, HKSdb.STATUSFILENAME)) Then Return (JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE)
         End If
         Return (JALTAZODatabaseErrors.OK)
     End Function
