@@ -152,9 +152,13 @@ Public Class PrintingTests
         Next
         Wrapped.GetColumns(WordWrapConstants.WordWrap)
         Wrapped.Columns.ColumnWidth(1) = 150
-        Dim Printed As Integer = Render(Wrapped).Count
-        Assert.Equal(Wrapped.TotalPages, Printed)
-        Assert.True(Printed >= 2)
+        Dim WrappedPages As List(Of Bitmap) = Render(Wrapped)
+        Assert.Equal(Wrapped.TotalPages, WrappedPages.Count)
+        Assert.True(WrappedPages.Count >= 2)
+        ' wrapped lines stand in their rows, none above the header in the page's margin
+        For Y As Integer = 0 To 40
+            Assert.Equal(Color.White.ToArgb(), WrappedPages(0).GetPixel(200, Y).ToArgb())
+        Next
     End Sub
 
     <Fact>
@@ -172,6 +176,24 @@ Public Class PrintingTests
         Pages = Render(LastOnly)
         Assert.True(SamePicture(Pages(0), Render(MakeReport(60, "Customers", ""))(0)))
         Assert.True(SamePicture(Pages(1), Render(MakeReport(60, "Customers", "Total"))(1)))
+
+        ' each header line holds its own text: the spaces of the line before don't move it
+        Dim OneSpace As HKReport = MakeReport(5, " " & vbCrLf & "B", ""), TwoSpaces As HKReport = MakeReport(5, "  " & vbCrLf & "B", "")
+        OneSpace.HeaderAlignment = HorizontalAlignment.Left
+        TwoSpaces.HeaderAlignment = HorizontalAlignment.Left
+        Assert.True(SamePicture(Render(OneSpace)(0), Render(TwoSpaces)(0)))
+
+        ' without a header font the header is printed in a default font
+        Dim NoFont As New HKReport With {.Data = MakeData(5)}
+        NoFont.HeaderFont = Nothing
+        NoFont.Header = "Customers"
+        Assert.Single(Render(NoFont))
+
+        ' a font tag gives its font, size, style and colour
+        Dim TagFont As Font = Nothing, TagColor As Color
+        Assert.True(NoFont.GetFontFromFontString("<FONT NAME=Arial SIZE=14 STYLE=bold;italic COLOR=#FF0000>", TagFont, TagColor))
+        Assert.Equal({14.0F, CSng(FontStyle.Bold Or FontStyle.Italic)}, {TagFont.Size, CSng(TagFont.Style)})
+        Assert.Equal(Color.Red.ToArgb(), TagColor.ToArgb())
     End Sub
 
     <Fact>
@@ -188,6 +210,16 @@ Public Class PrintingTests
         Assert.Equal(WordWrapConstants.ThreeDots, Cols.WordWrap(1))
         Assert.Equal(HorizontalAlignment.Left, Cols.ColumnNameAlignment(2))
         Assert.Equal(HorizontalAlignment.Right, Cols.ColumnDataAlignment(2))
+
+        ' indices are 0-based; a column or field goes with its name, field, width and settings
+        Assert.Equal({0, 2, -1}, {Cols.GetColumnIndex("Name", False), Cols.GetColumnIndex("Amount", True), Cols.GetColumnIndex("Nothing", False)})
+        Dim CityWidth As Single = Cols.ColumnWidth(1)
+        Cols.RemoveColumn("Name")
+        Assert.Equal({"City", "City", "Amount"}, {Cols.ColumnName(0), Cols.FieldName(0), Cols.FieldName(1)})
+        Assert.Equal(CityWidth, Cols.ColumnWidth(0))
+        Cols.RemoveField("City")
+        Assert.Equal({1, 0}, {Cols.Count, Cols.GetColumnIndex("Amount", True)})
+        Assert.Equal(HorizontalAlignment.Right, Cols.ColumnDataAlignment(0))
 
         Dim Own As New HKReport.ColumnDetails
         Own.AddColumn("Customer", "Name", 300)

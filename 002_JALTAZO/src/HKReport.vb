@@ -584,6 +584,7 @@ Public Class HKReport
         Dim tText As String
         Dim Y As Integer = tPageDetails.Margin.Top
         Dim Alignment As HorizontalAlignment = vHeaderAlignment
+        PrepareHeaderFooterArrayX(tData, IsHeader, CurrentPage)
 
         If IsHeader AndAlso CurrentPage > 1 AndAlso Not vPrintHeaderOnEachPage Then Exit Sub
         If Not IsHeader Then
@@ -736,7 +737,7 @@ Public Class HKReport
         '"HFArr" wird später relativ zur aktuellen Seite geprintet.
 
         HFArr = GetHeaderFooterData(UseHeader)
-        ReDim tmpArr(HFArr.Length - 1)
+        ReDim Preserve tmpArr(HFArr.Length - 1)
         For I = 0 To HFArr.Length - 1
             Dim A, B As Integer
             If HFArr(I).Line = ThisLine Then
@@ -833,6 +834,7 @@ Public Class HKReport
     Private Shared Function GetFontBaseLine(ByRef fnt As Font) As Integer
         Static BaseArr As New Collection
         Dim Baseline As Integer
+        If fnt Is Nothing Then fnt = New Font("Times New Roman", 12)
         Dim IFBF As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
 
         On Error GoTo ex_missing_baseline
@@ -840,7 +842,6 @@ Public Class HKReport
         Return Baseline
 
 ex_missing_baseline:
-        If fnt Is Nothing Then fnt = New Font("Times New Roman", 12)
         With fnt
             Baseline = .Height
         End With
@@ -929,10 +930,10 @@ ex_missing_baseline:
 
         Dim tstr As String = LCase(FontString)
         With tstr
-            .Replace("style", "").Replace(" ", "").Replace("=", "")
+            tstr = .Replace("style", "").Replace(" ", "").Replace("=", "")
         End With
 
-        If Replace(tstr, ";", "").Length > Replace(tstr, ";", "").Length Then
+        If LCase(FontString).Replace(" ", "").Replace("=", "").Length > tstr.Length Then
 
             tFontStyle = StyleStringToFontStyle( _
             CutRight(StringAddDoubleQuotes(CutLeft(LCase(FontString), "style=")), "color="))
@@ -951,7 +952,7 @@ ex_missing_baseline:
 
         ThisFont = New Font(FName, FSize, tFontStyle, GraphicsUnit.Point, 0)
         FontColor = CLR
-        Return True
+        Return Not ThisFont Is Nothing
 
     End Function
 
@@ -1498,15 +1499,17 @@ ex_missing_baseline:
                 If .StringsToPrint.Count < 1 Then Exit Sub
 
                 Dim X, Y As Single
+                Dim tBrush As New SolidBrush(.DataForeColor)
 
-                For I = 0 To .StringsToPrint.Count
+                For I = 0 To .StringsToPrint.Count - 1
                     On Error Resume Next
                     X = .StringsToPrintPositions(I).X
                     Y = .StringsToPrintPositions(I).Y
 
                     Graphics.DrawString(CStr(.StringsToPrint.Item(I + 1)), Fnt, _
-                                        New SolidBrush(.DataForeColor), X, Y)
+                                        tBrush, X, Y)
                 Next
+                tBrush.Dispose()
             End With
         End Sub
 
@@ -1754,8 +1757,9 @@ ex_missing_baseline:
             Dim tInd As Integer
             tInd = intGetColumnIndex(ColumnName, False)
 
-            RemoveColumn(tInd)
+            RemoveColumn(tInd - 1)
             vColumnName.Remove(tInd)
+            vFieldName.Remove(tInd)
         End Sub
 
         Public Sub RemoveColumn(ByVal Index As Integer)
@@ -1764,8 +1768,9 @@ ex_missing_baseline:
         End Sub
 
         Public Sub RemoveField(ByVal FieldName As String)
-            RemoveColumn(intGetFieldIndex(FieldName, False))
-            vFieldName.Remove(FieldName)
+            RemoveColumn(intGetFieldIndex(FieldName, True))
+            vColumnName.Remove(intGetFieldIndex(FieldName, False))
+            vFieldName.Remove(intGetFieldIndex(FieldName, False))
         End Sub
 
         Public Sub RemoveField(ByVal Index As Integer)
@@ -1777,9 +1782,9 @@ ex_missing_baseline:
             For Each tI As String In vColumnName
                 If tI = ColumnName Then
                     If NullBased Then
-                        Return tInd - 1
-                    Else
                         Return tInd
+                    Else
+                        Return tInd + 1
                     End If
                 End If
                 tInd += 1
@@ -1794,9 +1799,9 @@ ex_missing_baseline:
             For Each tI As String In vFieldName
                 If tI = FieldName Then
                     If NullBased Then
-                        Return tInd - 1
-                    Else
                         Return tInd
+                    Else
+                        Return tInd + 1
                     End If
                 End If
                 tInd += 1
