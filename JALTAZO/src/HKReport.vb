@@ -449,11 +449,9 @@ Public Class HKReport
     Public Function Preview(ByVal Data As DataSet, Optional ByVal UseLandscape As Boolean = False, _
             Optional ByVal ShowPreview As Boolean = True, _
             Optional ByVal WindowState As FormWindowState = FormWindowState.Maximized) As PrintDocument
-        Dim tDoc As PrintDocument
         vData = Data
         intPrint(UseLandscape, True, ShowPreview, WindowState, False)
-        tDoc = PrintDocument1
-        Return tDoc
+        Return PrintDocument1
     End Function
 
 #End Region
