@@ -808,7 +808,7 @@ Public Class HKReport
                     .Font = ThisFont
                     .Color = ThisFontColor
                     .Left = LastStartPos
-                    .Top = I * (GetFontBaseLine(ThisFont) + 2)
+                    .Top = I * (GetFontBaseLine(ThisFont) + LINE_DISTANCE)
                     .Text = tText
                     .Size = GetStringSize(.Text, ThisFont)
                 End With
@@ -816,10 +816,10 @@ Public Class HKReport
 
             If IsHeader Then
                 vHeaderData = tArr
-                vHeaderTop = (GetFontBaseLine(vHeaderFont) + 2) * TextArr.Length
+                vHeaderTop = (GetFontBaseLine(vHeaderFont) + LINE_DISTANCE) * TextArr.Length
             Else
                 vFooterData = tArr
-                vFooterTop = (GetFontBaseLine(vFooterFont) + 2) * TextArr.Length
+                vFooterTop = (GetFontBaseLine(vFooterFont) + LINE_DISTANCE) * TextArr.Length
 
             End If
         Next
