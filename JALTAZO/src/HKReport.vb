@@ -833,10 +833,10 @@ Public Class HKReport
         Static BaseArr As New Collection
         Dim Baseline As Integer
         If fnt Is Nothing Then fnt = New Font("Times New Roman", 12)
-        Dim IFBF As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
+        Dim FontKey As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
 
         On Error GoTo ex_missing_baseline
-        Baseline = BaseArr.Item(IFBF)
+        Baseline = BaseArr.Item(FontKey)
         Return Baseline
 
 ex_missing_baseline:
@@ -844,7 +844,7 @@ ex_missing_baseline:
             Baseline = .Height
         End With
 
-        BaseArr.Add(Baseline, IFBF)
+        BaseArr.Add(Baseline, FontKey)
         Return Baseline
     End Function
 
@@ -1060,7 +1060,7 @@ ex_missing_baseline:
 #Region "Getting Total Pages and Print Document -Object"
 
     Private Function GetTotalPages(ByVal PrSettings As PrinterSettings) As Integer
-        Dim VarRecordPosition, i, x As Integer
+        Dim VarRecordPosition, RecordLines, ExtraHeight As Integer
         Dim LastDataRow As Integer
         Dim PagesPrinted As Integer = 1
 
@@ -1070,16 +1070,16 @@ ex_missing_baseline:
             'Same layout as PrintPage: line 0 holds the column names, then the lines of each record.
             SetPageMargins(PagesPrinted)
             LastDataRow = 1
-            x = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
+            ExtraHeight = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
 
             Do Until VarRecordPosition > vData.Tables(0).DefaultView.Count - 1 OrElse _
             VarRecordPosition = vData.Tables(0).DefaultView.Count
 
-                i = GetRecordLines(VarRecordPosition)
-                Select Case .PageDetails.MarginWithHeader.Height + x - ((LastDataRow + i) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+                RecordLines = GetRecordLines(VarRecordPosition)
+                Select Case .PageDetails.MarginWithHeader.Height + ExtraHeight - ((LastDataRow + RecordLines) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
                     Case Is >= 0
                         VarRecordPosition += 1
-                        LastDataRow += i
+                        LastDataRow += RecordLines
 
                     Case Else
                         'Existing contents spills into footer.
@@ -1519,7 +1519,7 @@ ex_missing_baseline:
 
             'Sub prints Every String: no saving in Array of Strings to Print.
             With Variables
-                Dim tmpVar As Integer
+                Dim tmpX As Integer
                 Dim tmpStrings As String
                 Dim tmpColl As Collection
                 Dim tmpArray() As String
@@ -1554,10 +1554,10 @@ ex_missing_baseline:
                         While GetStringSize(tmpStrings & " " & tmpArray(I), Fnt).Width > Width
                             If tmpStrings = "" Then Exit While
 
-                            tmpVar = X
-                            PrepareStringAndLeftPos(tmpStrings, tmpVar, Fnt, Alignment, Width)
+                            tmpX = X
+                            PrepareStringAndLeftPos(tmpStrings, tmpX, Fnt, Alignment, Width)
 
-                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, tmpVar, Out_EndOfString)
+                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, tmpX, Out_EndOfString)
 
                             tmpStrings = ""
 
