@@ -1012,7 +1012,7 @@ ex_missing_baseline:
 #Region "Draw"
 
     Private Shared Function GetStringSize(ByVal Text As String, ByVal Fnt As Font) As SizeF
-        Return GetString(Text, Fnt)
+        Return MeasureString(Text, Fnt)
     End Function
 
 
@@ -1025,7 +1025,7 @@ ex_missing_baseline:
                     ByVal Alignment As HorizontalAlignment, ByVal X As Integer, ByVal Width As Integer, _
                     ByRef Grph As Graphics) As Integer
         Dim tWidth As Integer
-        tWidth = CInt(GetString(Text, Fnt, Grph).Width)
+        tWidth = CInt(MeasureString(Text, Fnt, Grph).Width)
         Select Case Alignment
             Case HorizontalAlignment.Left
                 Return X
@@ -1415,7 +1415,7 @@ ex_missing_baseline:
                                         Graphics)
 
 
-                        While CInt(GetString(Arr(I) & " ", .DataFont, Graphics).Width) > _
+                        While CInt(MeasureString(Arr(I) & " ", .DataFont, Graphics).Width) > _
                               ColumnWidth
 
                             'If string isn't shorter/no =possibel to shorten
@@ -1466,7 +1466,7 @@ ex_missing_baseline:
 
                     Arr = Split(Text, " ")
                     For I = 0 To Arr.Length - 1
-                        While CInt(GetString(Arr(I) & " ", .DataFont, Graphics).Width) > ColumnWidth
+                        While CInt(MeasureString(Arr(I) & " ", .DataFont, Graphics).Width) > ColumnWidth
                             If Arr(I).Length < 3 Then
                                 Exit While
                             End If

@@ -35,7 +35,7 @@ Friend Module ReportRoutines
     ''' The size of a text in a font, measured on Grph or, when it is Nothing, on a screen
     ''' compatible bitmap.
     ''' </summary>
-    Public Function GetString(ByVal Text As String, ByVal Fnt As Font, Optional ByVal Grph As Graphics = Nothing) As SizeF
+    Public Function MeasureString(ByVal Text As String, ByVal Fnt As Font, Optional ByVal Grph As Graphics = Nothing) As SizeF
         If Grph IsNot Nothing Then Return Grph.MeasureString(Text, Fnt)
         Using Bmp As New Bitmap(1, 1), G As Graphics = Graphics.FromImage(Bmp)
             Return G.MeasureString(Text, Fnt)
