@@ -449,11 +449,9 @@ Public Class HKReport
     Public Function Preview(ByVal Data As DataSet, Optional ByVal UseLandscape As Boolean = False, _
             Optional ByVal ShowPreview As Boolean = True, _
             Optional ByVal WindowState As FormWindowState = FormWindowState.Maximized) As PrintDocument
-        Dim tDoc As PrintDocument
         vData = Data
         intPrint(UseLandscape, True, ShowPreview, WindowState, False)
-        tDoc = PrintDocument1
-        Return tDoc
+        Return PrintDocument1
     End Function
 
 #End Region
@@ -810,7 +808,7 @@ Public Class HKReport
                     .Font = ThisFont
                     .Color = ThisFontColor
                     .Left = LastStartPos
-                    .Top = I * (GetFontBaseLine(ThisFont) + 2)
+                    .Top = I * (GetFontBaseLine(ThisFont) + LINE_DISTANCE)
                     .Text = tText
                     .Size = GetStringSize(.Text, ThisFont)
                 End With
@@ -818,10 +816,10 @@ Public Class HKReport
 
             If IsHeader Then
                 vHeaderData = tArr
-                vHeaderTop = (GetFontBaseLine(vHeaderFont) + 2) * TextArr.Length
+                vHeaderTop = (GetFontBaseLine(vHeaderFont) + LINE_DISTANCE) * TextArr.Length
             Else
                 vFooterData = tArr
-                vFooterTop = (GetFontBaseLine(vFooterFont) + 2) * TextArr.Length
+                vFooterTop = (GetFontBaseLine(vFooterFont) + LINE_DISTANCE) * TextArr.Length
 
             End If
         Next
@@ -835,10 +833,10 @@ Public Class HKReport
         Static BaseArr As New Collection
         Dim Baseline As Integer
         If fnt Is Nothing Then fnt = New Font("Times New Roman", 12)
-        Dim IFBF As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
+        Dim FontKey As String = fnt.Name & "_" & fnt.Size & "_" & CInt(fnt.Style).ToString
 
         On Error GoTo ex_missing_baseline
-        Baseline = BaseArr.Item(IFBF)
+        Baseline = BaseArr.Item(FontKey)
         Return Baseline
 
 ex_missing_baseline:
@@ -846,7 +844,7 @@ ex_missing_baseline:
             Baseline = .Height
         End With
 
-        BaseArr.Add(Baseline, IFBF)
+        BaseArr.Add(Baseline, FontKey)
         Return Baseline
     End Function
 
@@ -1014,7 +1012,7 @@ ex_missing_baseline:
 #Region "Draw"
 
     Private Shared Function GetStringSize(ByVal Text As String, ByVal Fnt As Font) As SizeF
-        Return GetString(Text, Fnt)
+        Return MeasureString(Text, Fnt)
     End Function
 
 
@@ -1027,7 +1025,7 @@ ex_missing_baseline:
                     ByVal Alignment As HorizontalAlignment, ByVal X As Integer, ByVal Width As Integer, _
                     ByRef Grph As Graphics) As Integer
         Dim tWidth As Integer
-        tWidth = CInt(GetString(Text, Fnt, Grph).Width)
+        tWidth = CInt(MeasureString(Text, Fnt, Grph).Width)
         Select Case Alignment
             Case HorizontalAlignment.Left
                 Return X
@@ -1062,7 +1060,7 @@ ex_missing_baseline:
 #Region "Getting Total Pages and Print Document -Object"
 
     Private Function GetTotalPages(ByVal PrSettings As PrinterSettings) As Integer
-        Dim VarRecordPosition, i, x As Integer
+        Dim VarRecordPosition, RecordLines, ExtraHeight As Integer
         Dim LastDataRow As Integer
         Dim PagesPrinted As Integer = 1
 
@@ -1072,16 +1070,16 @@ ex_missing_baseline:
             'Same layout as PrintPage: line 0 holds the column names, then the lines of each record.
             SetPageMargins(PagesPrinted)
             LastDataRow = 1
-            x = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
+            ExtraHeight = IIf(.PrintLines = PrintLineConstants.Vertical OrElse .PrintLines = PrintLineConstants.None, 2, 0)
 
             Do Until VarRecordPosition > vData.Tables(0).DefaultView.Count - 1 OrElse _
             VarRecordPosition = vData.Tables(0).DefaultView.Count
 
-                i = GetRecordLines(VarRecordPosition)
-                Select Case .PageDetails.MarginWithHeader.Height + x - ((LastDataRow + i) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
+                RecordLines = GetRecordLines(VarRecordPosition)
+                Select Case .PageDetails.MarginWithHeader.Height + ExtraHeight - ((LastDataRow + RecordLines) * (GetFontBaseLine(.DataFont) + LINE_DISTANCE))
                     Case Is >= 0
                         VarRecordPosition += 1
-                        LastDataRow += i
+                        LastDataRow += RecordLines
 
                     Case Else
                         'Existing contents spills into footer.
@@ -1417,7 +1415,7 @@ ex_missing_baseline:
                                         Graphics)
 
 
-                        While CInt(GetString(Arr(I) & " ", .DataFont, Graphics).Width) > _
+                        While CInt(MeasureString(Arr(I) & " ", .DataFont, Graphics).Width) > _
                               ColumnWidth
 
                             'If string isn't shorter/no =possibel to shorten
@@ -1468,7 +1466,7 @@ ex_missing_baseline:
 
                     Arr = Split(Text, " ")
                     For I = 0 To Arr.Length - 1
-                        While CInt(GetString(Arr(I) & " ", .DataFont, Graphics).Width) > ColumnWidth
+                        While CInt(MeasureString(Arr(I) & " ", .DataFont, Graphics).Width) > ColumnWidth
                             If Arr(I).Length < 3 Then
                                 Exit While
                             End If
@@ -1521,7 +1519,7 @@ ex_missing_baseline:
 
             'Sub prints Every String: no saving in Array of Strings to Print.
             With Variables
-                Dim tmpVar As Integer
+                Dim tmpX As Integer
                 Dim tmpStrings As String
                 Dim tmpColl As Collection
                 Dim tmpArray() As String
@@ -1556,10 +1554,10 @@ ex_missing_baseline:
                         While GetStringSize(tmpStrings & " " & tmpArray(I), Fnt).Width > Width
                             If tmpStrings = "" Then Exit While
 
-                            tmpVar = X
-                            PrepareStringAndLeftPos(tmpStrings, tmpVar, Fnt, Alignment, Width)
+                            tmpX = X
+                            PrepareStringAndLeftPos(tmpStrings, tmpX, Fnt, Alignment, Width)
 
-                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, tmpVar, Out_EndOfString)
+                            Graphics.DrawString(tmpStrings, Fnt, tmpBrush, tmpX, Out_EndOfString)
 
                             tmpStrings = ""
 
