@@ -35,11 +35,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
  Friend Function GetMyBaseItems() As System.Windows.Forms.ComboBox.ObjectCollection
 
-   Static Item As System.Windows.Forms.ComboBox.ObjectCollection
-
-   Item = MyBase.Items
-
-   GetMyBaseItems = Item
+   GetMyBaseItems = MyBase.Items
 
  End Function
 
