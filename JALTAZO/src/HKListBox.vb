@@ -873,8 +873,6 @@ Public Class HKListBox
         ''' <summary>
         ''' Default makes coll(i) mean the back colour of item i. The item object itself is
         ''' reached through Item(i).
-        ''' </summary>
-        ''' <summary>
         ''' An Index outside the items (-1) stands for the list box's own colour, as in HKComboBox.
         ''' </summary>
         Default Public Property BackColor(ByVal Index As Integer) As Color
