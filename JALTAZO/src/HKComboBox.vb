@@ -4,7 +4,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
 #Region "          #region declaration          "
 
-#Region "    used for sorting the collection"
+#Region "    variables of the control"
 
  Private imgs As ImageList
  Private vImageAlign As HKVerticalAlignment    ' the way the image is aligned in the edit field of the combobox
@@ -49,7 +49,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
  End Sub
 
 
-#Region "          Variables for enumerating         "
+#Region "          Adding items         "
 
  ' used for adding items
  Friend Function intAddItem( _
@@ -932,7 +932,7 @@ Public Class HKComboBox : Inherits System.Windows.Forms.ComboBox
 
    End Sub
 
-   ' the simple methods (clear, remove and RemoveAt) can directly be forwarded
+   ' the simple methods (clear and RemoveAt) can directly be forwarded
    ' to the owner
 
    Public Sub Clear()
