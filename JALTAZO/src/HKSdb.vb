@@ -46,7 +46,7 @@ Imports ADODB
     Public Const STATUSFILENAME As String = "_Status.txt"
 
     Private Cn As Connection
-    Private DB As String
+    Private ConnectionString As String
     Private vWorkFile As String
     Private vDBPath As String
     Private vdbWildcardAnyChar As String
@@ -414,7 +414,7 @@ Imports ADODB
         If Cn Is Nothing Then Return JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE
         Try
             CloseDB()
-            Cn.Open(DB)
+            Cn.Open(ConnectionString)
         Catch ex As Exception
             Return JALTAZODatabaseErrors.ERROR_UNABLE_TO_OPEN_DATABASE
         End Try
@@ -432,7 +432,7 @@ Imports ADODB
         ' Resets important variables.
         CloseDB()
         Cn = Nothing
-        DB = ""
+        ConnectionString = ""
         vWorkFile = ""
         vDBPath = ""
         vdbWildcardAnyChar = ""
@@ -462,8 +462,8 @@ Imports ADODB
             Cn.CommandTimeout = CommandTimeout
             Cn.Mode = If(dbOpenExclusive, ConnectModeEnum.adModeShareExclusive, ConnectModeEnum.adModeShareDenyNone) Or _
                       If(dbReadOnly, ConnectModeEnum.adModeRead, ConnectModeEnum.adModeReadWrite)
-            DB = GetConnectionString(DBType, DatabaseFile, WorkFile, UserName, Password, dbPassword)
-            Cn.Open(DB)
+            ConnectionString = GetConnectionString(DBType, DatabaseFile, WorkFile, UserName, Password, dbPassword)
+            Cn.Open(ConnectionString)
         Catch ex As Exception
             If ShowErrorMessage Then
                 MessageBox.Show(GetLanguageTextReplaced("UnableToOpenDatabase", New String() {"DATABASEFILE", DatabaseFile, "ERRORMESSAGE", ex.Message}, ThisLanguage), _
