@@ -165,17 +165,17 @@ Public Class HKDirListBox
   Public Event PatternChange()
 
 
-  Private Sub DriveListBox_BackColorChanged(ByVal sender As Object, _
+  Private Sub DirListBox_BackColorChanged(ByVal sender As Object, _
     ByVal e As EventArgs) Handles MyBase.BackColorChanged
     DirListBox1.BackColor = Me.BackColor
   End Sub
 
-  Private Sub DriveListBox_FontChanged(ByVal sender As Object, _
+  Private Sub DirListBox_FontChanged(ByVal sender As Object, _
     ByVal e As EventArgs) Handles MyBase.FontChanged
     DirListBox1.Font = Me.Font
   End Sub
 
-  Private Sub DriveListBox_ForeColorChanged(ByVal sender As Object, _
+  Private Sub DirListBox_ForeColorChanged(ByVal sender As Object, _
     ByVal e As EventArgs) Handles MyBase.ForeColorChanged
     DirListBox1.ForeColor = Me.ForeColor
   End Sub
