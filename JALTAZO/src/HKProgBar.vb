@@ -378,9 +378,9 @@ Public Class HKProgBar
         MouseWasDown = False
     End Sub
 
-    Private Function GetPercentage(ByVal Value1 As Single, ByVal Value2 As Single) As Byte
-        If Value2 = 0 Then Return 0
-        Return CByte(Value1 / Value2 * 100)
+    Private Function GetPercentage(ByVal Part As Single, ByVal Total As Single) As Byte
+        If Total = 0 Then Return 0
+        Return CByte(Part / Total * 100)
     End Function
 
     Private Sub SetPercentage(ByRef Pb As ProgressBar, ByVal Value As Integer, ByRef lbl As Label)
