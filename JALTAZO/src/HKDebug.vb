@@ -8,7 +8,7 @@ Public Class HKDebug
 
   Public Shared Sub WriteLine(ByVal PathOrFileName As String, ByVal WriteLine As String)
 
-    GetDirectory(PathOrFileName)
+    SetPathOrFileName(PathOrFileName)
     HKDebug.WriteLine(WriteLine)
 
   End Sub
@@ -17,13 +17,13 @@ Public Class HKDebug
     IO.File.AppendAllText(IO.Path.Combine(Path, FileName), WriteLine & Environment.NewLine)
   End Sub
 
-  Private Shared Sub GetDirectory(ByVal ThisDir As String)
+  Private Shared Sub SetPathOrFileName(ByVal PathOrFileName As String)
 
     ' a folder becomes the path, anything else the file name (with or without its own path)
-    If IO.Directory.Exists(ThisDir) Then
-      Path = ThisDir
+    If IO.Directory.Exists(PathOrFileName) Then
+      Path = PathOrFileName
     Else
-      FileName = ThisDir
+      FileName = PathOrFileName
     End If
 
   End Sub
