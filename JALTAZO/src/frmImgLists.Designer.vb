@@ -22,7 +22,7 @@ Partial Class frmImgLists
         Me.imglFolders = New System.Windows.Forms.ImageList(Me.components)
         Me.SuspendLayout()
         '
-        'imglFolders (the art is missing: blank placeholders)
+        'imglFolders
         '
         Me.imglFolders.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
         Me.imglFolders.ImageSize = New System.Drawing.Size(16, 16)
