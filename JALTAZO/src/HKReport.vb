@@ -544,7 +544,7 @@ Public Class HKReport
 
             PrintHeaderFooter(vHeaderData, True, e)
             PrintHeaderFooter(vFooterData, False, e)
-            Dim RecordPosition, LastLine, EndOfDataOnCurrentLine As Integer
+            Dim RecordPosition, LastLine As Integer
 
             RecordPosition = CurrentRecord
             LastLine = 0
@@ -629,7 +629,7 @@ Public Class HKReport
     Private Function PrintRecord(ByVal RecordPosition As Integer, ByRef LastLine As Integer, _
                     ByVal e As System.Drawing.Printing.PrintPageEventArgs) As Boolean
 
-        Dim I, ColsInitialized, EndOfData, LastLineTmp, LastLineOfData, X As Integer
+        Dim I, EndOfData, LastLineTmp, LastLineOfData, X As Integer
         Dim tY As Integer
 
         If Draw.Variables.StringsToPrint Is Nothing Then Draw.Variables.StringsToPrint = New Collection
@@ -707,7 +707,6 @@ Public Class HKReport
     End Function
 
     Private Function GetHeaderFooterData(ByVal UseHeader As Boolean) As HeaderFooterData()
-        Dim tmp() As HeaderFooterData
         If UseHeader Then
 
             GetHeaderFooterData = vHeaderData
@@ -723,7 +722,7 @@ Public Class HKReport
 
 
     Private Sub PrepareHeaderFooterArrayX(ByRef tmpArr() As HeaderFooterData, ByVal UseHeader As Boolean, ByVal ThisLine As Integer)
-        Dim I, ArrIndex As Integer
+        Dim I As Integer
         Dim tText, tChar As String
         Dim ThisString As String
         Dim HFArr() As HeaderFooterData
@@ -758,7 +757,7 @@ Public Class HKReport
     End Sub
 
     Private Sub PrepareHeaderFooterArrayY(ByRef tmpArr() As HeaderFooterData, ByVal IsHeader As Boolean)
-        Dim I, ArrIndex As Integer
+        Dim I As Integer
         Dim tText As String
         Dim ThisString As String
         Dim LastStartPos As Integer
@@ -1521,7 +1520,6 @@ ex_missing_baseline:
             With Variables
                 Dim tmpX As Integer
                 Dim tmpStrings As String
-                Dim tmpColl As Collection
                 Dim tmpArray() As String
                 Dim tmpXLeft, I As Integer
                 Dim tmpBrush As SolidBrush
@@ -1648,7 +1646,7 @@ ex_missing_baseline:
             With Variables
                 'Row = -1 --> column names
 
-                Dim X, I, X_End, Vert As Integer
+                Dim X, I, X_End As Integer
                 Dim Y_Start, Y_End As Integer
                 Dim ThisFont As Font
                 With Variables
@@ -1809,7 +1807,6 @@ ex_missing_baseline:
         End Function
 
         Public Function GetColumnIndex(ByVal Name As String, ByVal IsFieldName As Boolean) As Integer
-            Dim I, tInd As Integer
             If IsFieldName = False Then Return intGetColumnIndex(Name, True)
             Return intGetFieldIndex(Name, True)
         End Function
