@@ -629,14 +629,11 @@ Public Class HKReport
     Private Function PrintRecord(ByVal RecordPosition As Integer, ByRef LastLine As Integer, _
                     ByVal e As System.Drawing.Printing.PrintPageEventArgs) As Boolean
 
-        Dim I, EndOfData, LastLineTmp, LastLineOfData, X As Integer
-        Dim tY As Integer
+        Dim I, EndOfData, LastLineOfData, X As Integer
 
         If Draw.Variables.StringsToPrint Is Nothing Then Draw.Variables.StringsToPrint = New Collection
         ReDim Preserve Draw.Variables.StringsToPrintPositions(0)
 
-        LastLineTmp = LastLine
-        tY = vHeaderTop
         LastLineOfData = LastLine
         With Draw.Variables
             'Hier wird Array erstellt.
@@ -905,7 +902,7 @@ ex_missing_baseline:
 
     Public Function GetFontFromFontString(ByVal FontString As String, _
                      ByRef ThisFont As Font, ByRef FontColor As Color) As Boolean
-        Dim All, FName As String
+        Dim FName As String
         Dim FSize As Single
         Dim tFontStyle As FontStyle
         Dim FColor As String
@@ -1582,12 +1579,9 @@ ex_missing_baseline:
                 Dim DrawEvenColumnsBackground, DrawOddColumnsBackground As Boolean
                 Dim EvenColumnsBackgroundColor, OddColumnsBackgroundColor As Color
 
-                '''''''''''Farbe Hintergrund für Column Names.
-                Dim ThisBrush As SolidBrush = New SolidBrush(.ColumnNameBackColor)
                 GetColumnHeaderBackgroundColors(DrawEvenColumnsBackground, _
                         DrawOddColumnsBackground, EvenColumnsBackgroundColor, _
                         OddColumnsBackgroundColor)
-                Dim Cvar As Integer = 0
 
                 If DrawEvenColumnsBackground OrElse DrawOddColumnsBackground Then
                     Dim tX As Single = .PageDetails.MarginWithHeader.Left
@@ -1731,7 +1725,6 @@ ex_missing_baseline:
                             Optional ByVal WordWrap As WordWrapConstants = WordWrapConstants.ThreeDots, _
                             Optional ByVal AlignColumnName As HorizontalAlignment = HorizontalAlignment.Center, _
                             Optional ByVal AlignData As HorizontalAlignment = HorizontalAlignment.Left)
-            Dim ComeBack As Boolean = True
 
             If vColumnName Is Nothing Then vColumnName = New Collection
             If vFieldName Is Nothing Then vFieldName = New Collection
